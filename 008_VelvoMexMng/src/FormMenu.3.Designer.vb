@@ -1,0 +1,4 @@
+Partial Class FormMenu
+    Inherits System.Windows.Forms.Form
+
+End Class
