@@ -886,6 +886,13 @@ Class MP
         Session("ItemCnt") = Nothing
     End Sub
 
+    ' ログインしていない新しいセッションでもDBPath等を読み込む(CommonPrepがVelvoMexNoLoginへ送れるように)
+    Private Sub MP_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        If Session("DBPath") Is Nothing Then
+            SessionInit()
+        End If
+    End Sub
+
     Sub SessionInit()
         Dim Wstr As String
         Dim WstrDef As String
@@ -3906,6 +3913,11 @@ Class MP
     End Function
 
     Sub DeleteDirectory(ByVal dir As String)
+        Dim di As New DirectoryInfo(dir)
+        'すべてのファイルの読み込み専用属性をオフにする
+        RemoveReadonlyAttribute(di)
+        '削除する
+        di.Delete(True)
     End Sub
 
 

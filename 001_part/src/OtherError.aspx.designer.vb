@@ -1,0 +1,5 @@
+Partial Public Class OtherError
+
+    Protected WithEvents lblMsg As Global.System.Web.UI.WebControls.Label
+
+End Class
