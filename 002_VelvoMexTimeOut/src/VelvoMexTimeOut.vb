@@ -177,17 +177,17 @@ Module VelvoMexTimeOut
                     ' The filter includes both timestamps, so a row whose LastAction changed since
                     ' the read no longer matches and is kept.
                     w1 = "UID = '" & Replace(.UID, "'", "''") & "' AND LoginTime = #" & Format(.LoginTime, "") & "# AND LastAction = #" & Format(.LastAction, "") & "#"
-                End If
 
-                ixx = 0
+                    ixx = 0
 
-                If DBFunctionR.RecordCountGet(DBFunctionR.cn1, DBFunctionR.cmd1, DBFunctionR.dr1, "VelvoMex6", "UserWorkTable", w1, ixx, "645") = False Then
-                    End
-                End If
-
-                If ixx > 0 Then
-                    If DBFunctionR.RecordDelete(DBFunctionR.cn1, DBFunctionR.cmd1, DBFunctionR.dr1, "VelvoMex6", "UserWorkTable", w1, "646") = False Then
+                    If DBFunctionR.RecordCountGet(DBFunctionR.cn1, DBFunctionR.cmd1, DBFunctionR.dr1, "VelvoMex6", "UserWorkTable", w1, ixx, "645") = False Then
                         End
+                    End If
+
+                    If ixx > 0 Then
+                        If DBFunctionR.RecordDelete(DBFunctionR.cn1, DBFunctionR.cmd1, DBFunctionR.dr1, "VelvoMex6", "UserWorkTable", w1, "646") = False Then
+                            End
+                        End If
                     End If
                 End If
 
