@@ -518,7 +518,7 @@ GoDBNewMakeExit:
   '****************************************************************************
   '機能 : DB再構築+コンパクト化を行う
   '****************************************************************************
-  Public Function CompactDB2(ByVal Sno As String) As Boolean
+  Public Function CompactDB(ByVal Sno As String) As Boolean
 
     ' One JetEngine instance is reused for every file in the sequence below.
     Dim ObjJetEngine As New JRO.JetEngine    '再構築用オブジェクト
@@ -529,18 +529,18 @@ GoDBNewMakeExit:
 
     DataArea.ClupErr = False    'エラーフラグ初期化
     ' The result stays True unless the Catch block runs.
-    CompactDB2 = True
+    CompactDB = True
 
     ' Each file follows the same order: remove any leftover target, compact into it, copy it over
     ' the original, then remove it. Jet needs the source file closed by all users, otherwise
     ' CompactDatabase raises an error.
     Try
       'コンパクト１
-      DbFileName1 = DataArea.DBPath + "\Velvomex1." + DataArea.Ext  'FileAccessのファイル名
+      DbFileName1 = DataArea.DBPath + "\VelvoMex1." + DataArea.Ext  'FileAccessのファイル名
       ' For example, with DBPath "D:\Share\VelvoMexDb" and an Ext of "mdb", the target is
-      ' "D:\Share\VelvoMexDb\NewVelvomex1.mdb".
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex1." + DataArea.Ext    '新しいファイル名
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      ' "D:\Share\VelvoMexDb\NewVelvoMex1.mdb".
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex1." + DataArea.Ext    '新しいファイル名
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       ' CompactDatabase fails if the target file already exists, so a leftover from an earlier run
@@ -555,9 +555,9 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト２
-      DbFileName1 = DataArea.DBPath + "\Velvomex2." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex2." + DataArea.Ext
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      DbFileName1 = DataArea.DBPath + "\VelvoMex2." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex2." + DataArea.Ext
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       IO.File.Delete(DbFileName2)    '旧ファイル削除
@@ -566,9 +566,9 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト３
-      DbFileName1 = DataArea.DBPath + "\Velvomex3." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex3." + DataArea.Ext
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      DbFileName1 = DataArea.DBPath + "\VelvoMex3." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex3." + DataArea.Ext
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       IO.File.Delete(DbFileName2)    '旧ファイル削除
@@ -577,9 +577,9 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト４
-      DbFileName1 = DataArea.DBPath + "\Velvomex4." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex4." + DataArea.Ext
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      DbFileName1 = DataArea.DBPath + "\VelvoMex4." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex4." + DataArea.Ext
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       IO.File.Delete(DbFileName2)    '旧ファイル削除
@@ -588,9 +588,9 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト5
-      DbFileName1 = DataArea.DBPath + "\Velvomex5." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex5." + DataArea.Ext
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      DbFileName1 = DataArea.DBPath + "\VelvoMex5." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex5." + DataArea.Ext
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       IO.File.Delete(DbFileName2)    '旧ファイル削除
@@ -599,8 +599,8 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト6
-      DbFileName1 = DataArea.DBPath + "\Velvomex6." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex6." + DataArea.Ext
+      DbFileName1 = DataArea.DBPath + "\VelvoMex6." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex6." + DataArea.Ext
       DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
       ' File 6 is the one target here whose connection string carries no password.
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName2
@@ -611,9 +611,9 @@ GoDBNewMakeExit:
       IO.File.Delete(DbFileName2)
 
       'コンパクト8
-      DbFileName1 = DataArea.DBPath + "\Velvomex8." + DataArea.Ext
-      DbFileName2 = DataArea.DBPath + "\NewVelvomex8." + DataArea.Ext
-      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DbFileName1
+      DbFileName1 = DataArea.DBPath + "\VelvoMex8." + DataArea.Ext
+      DbFileName2 = DataArea.DBPath + "\NewVelvoMex8." + DataArea.Ext
+      DbSourceName1 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName1
       DbSourceName2 = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='DB_PASSWORD_PLACEHOLDER';Data Source=" & DbFileName2
 
       IO.File.Delete(DbFileName2)    '旧ファイル削除
@@ -631,10 +631,15 @@ GoDBNewMakeExit:
       MsgBox("MsgDB202 データベースにアクセス出来ませんでした。 (" & Sno & ")", 0, DataArea.Title1)
       ' The exception is not rethrown, so the caller learns of the failure only through this False
       ' result and the message box.
-      CompactDB2 = False
+      CompactDB = False
 
     End Try
 
   End Function
+
+  ' フォルダ削除（無い時は何もしない）
+  Sub DeleteDirectory(ByVal dir As String)
+    If System.IO.Directory.Exists(dir) Then System.IO.Directory.Delete(dir, True)
+  End Sub
 
 End Module

@@ -250,6 +250,11 @@ Public Class FormVelvoMexInit
         ' AppSettingsReader.GetValue throws if the DBPath key is missing from the configuration.
         DBPath = reader.GetValue("DBPath", Type.GetType("System.String")).ToString
 
+        ' No databases yet: they are made in a folder the user chooses (DBNewMake moves DBPath there).
+        If Not File.Exists(DBPath & "\VelvoMex1." & Ext) AndAlso FBD.ShowDialog() = DialogResult.OK Then
+            DBNewMake(FBD.SelectedPath)
+        End If
+
         If Not DBOpen(cn1, "VelvoMex1", "1") Then
             End
         End If
