@@ -72,7 +72,7 @@ Public Class InitTests
         For Each d In {"CSV", "RAttachSave", "ResAttachFile", "SAttachSave", "SaveTemp"}
             Assert.True(Directory.Exists(Db & "/" & d), d)
         Next
-        Assert.Empty(Directory.GetFiles(Db, "New*"))
+        Assert.Equal(8, Directory.GetFiles(Db).Length)   ' compacted in place: no copy left beside them
         Assert.Equal(2, Rows("VelvoMex2", "IndSectionInfo"))
         Assert.Equal(1, Rows("VelvoMex2", "UserInfo"))
         For Each t In {"VelvoMex2 SectionInfo", "VelvoMex2 ArcInfo", "VelvoMex3 DataInfo", "VelvoMex4 AddresseeInfo", "VelvoMex5 LogFile", "VelvoMex6 UserWorkTable", "VelvoMex8 MailQueue"}
