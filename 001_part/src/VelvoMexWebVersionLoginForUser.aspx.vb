@@ -47,8 +47,13 @@ Partial Public Class VelvoMexWebVersionLoginForUser
             If Rcode <> "" Then
                 Select Case Rcode
                     Case "0"
-                        lblMsg.Text = Session("Msg2008")
-                        Exit Sub
+                        ' 該当なしの時はユーザ情報が開いたまま
+                        .UserInfoClose(.cn2, Rcode)
+                        If Rcode = "" Then
+                            lblMsg.Text = Session("Msg2008")
+                            Exit Sub
+                        End If
+                        Session("EMsg") = Session("Msg2013") & "(" & "2055" & ")"
                     Case "2010"
                         Session("EMsg") = Session("Msg2010") & "(" & "2053" & ")"
                     Case "2011"
