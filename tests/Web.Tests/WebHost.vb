@@ -3,13 +3,13 @@ Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
-' Makes the databases as VelvoMexInit does (DBMake.DBNewMake, then FormVelvoMexInit's ButtonInit),
-' copies the web root with DBPath pointed at them, and hosts it with 001_part/host.sh.
+' Makes the databases as VelvoMexInit does (tests/Shared TestDb), copies the web root with DBPath pointed
+' at them, and hosts it with 001_part/host.sh.
 Public Class WebHost
     Implements IDisposable
 
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "velvomex-web-" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly DBPath As String = Path.Combine(Root, "VelvoMexDb")
+    Public ReadOnly DBPath As String
     Public ReadOnly BaseUrl As String
     Private ReadOnly Env As New Dictionary(Of String, String)
     Private ReadOnly Repo As String
@@ -19,8 +19,7 @@ Public Class WebHost
         Do Until File.Exists(Path.Combine(Repo, "VelvoMex.sln"))
             Repo = Path.GetDirectoryName(Repo.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        Directory.CreateDirectory(Root)
-        MakeDatabases()
+        DBPath = TestDb.Make()
 
         Dim web = Path.Combine(Root, "web")
         CopyTree(Path.Combine(Repo, "001_part", "web"), web)
@@ -46,25 +45,6 @@ Public Class WebHost
             Threading.Thread.Sleep(500)
         Next
         Throw New Exception("the web host did not answer at " & BaseUrl)
-    End Sub
-
-    Private Sub MakeDatabases()
-        Dim asm = GetType(VelvoMexInit.FormVelvoMexInit).Assembly
-        asm.GetType("VelvoMexInit.DBMake").GetMethod("DBNewMake").Invoke(Nothing, {Root})
-        Using f As New VelvoMexInit.FormVelvoMexInit
-            Dim t As New Windows.Forms.Timer With {.Interval = 100}
-            ' ButtonInit asks Yes/No first and ends with an OK box.
-            AddHandler t.Tick, Sub()
-                                   For Each box In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
-                                       For Each b In box.Controls.OfType(Of Windows.Forms.Button)()
-                                           If b.Text = "Yes" OrElse b.Text = "OK" OrElse b.Text = "はい" Then b.PerformClick() : Exit For
-                                       Next
-                                   Next
-                               End Sub
-            t.Start()
-            GetType(VelvoMexInit.FormVelvoMexInit).GetMethod("ButtonInit_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
-            t.Stop()
-        End Using
     End Sub
 
     Private Shared Sub CopyTree(src As String, dest As String)
@@ -103,9 +83,11 @@ Public Class WebHost
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Host("stop")
-        Try
-            Directory.Delete(Root, True)
-        Catch
-        End Try
+        For Each d In {Root, Path.GetDirectoryName(DBPath)}
+            Try
+                Directory.Delete(d, True)
+            Catch
+            End Try
+        Next
     End Sub
 End Class
