@@ -30,13 +30,10 @@ Public Class MailSendTests
         End Try
     End Sub
 
-    ' The server and sender as 008 FormMailNotice stores them.
+    ' ControlInfo's SMTPServer and SenderAddr, which 008 FormMailNotice sets.
     Private Shared Sub SetServer(server As String, sender As String)
         Assert.True(DBOpen(cn1, "VelvoMex1", "t1"))
-        ControlRead(ControlInfo)
-        ControlInfo.SMTPServer = server
-        ControlInfo.SenderAddr = sender
-        ControlWrite(ControlInfo)
+        Assert.True(RecordUpdate(cn1, cmd1, dr1, "VelvoMex1", "ControlInfo", "TRUE", "SMTPServer = '" & server & "', SenderAddr = '" & sender & "'", "", "t1"))
         Assert.True(DBClose(cn1, "t1"))
     End Sub
 
@@ -210,8 +207,3 @@ Public Class MailSendTests
 
 End Class
 
-' The linked DataAccess holds VB's End, which only an exe may compile: this exe's entry point (unused).
-Module Program
-    Sub Main()
-    End Sub
-End Module
