@@ -1,0 +1,7 @@
+''' <summary>
+''' データベースのバックアップ
+''' </summary>
+Public Class FormDBBackUp
+    Inherits System.Windows.Forms.Form
+
+End Class
