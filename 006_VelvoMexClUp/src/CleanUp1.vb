@@ -352,8 +352,8 @@ Module CleanUp1
         UserWhere = "CloseMark = TRUE"
         If RecordCountGet(cn22, cmd22, dr22, "VelvoMex2", "UserInfo", UserWhere, UserCount, "514") = False Then End
         If UserCount > 0 Then
+            UserNo = 0
             For i = 1 To UserCount
-                UserNo = 0
                 If RecordGet(cn22, cmd22, dr22, "VelvoMex2", "UserInfo", UserWhere, UserNo, "515") = False Then End
                 UserInfoRead(dr22, UserInfo)
 

@@ -161,7 +161,7 @@ Module VelvoMexClUp
                                                         Exit Sub
                                                     End If
                                                     ProcessFork(True, tpdvn, Timer2Pro)
-                                                    DummyClose()
+                                                    DummyClose1()
                                                     chkflg = False
                                                 End If
                                             End If
@@ -185,7 +185,7 @@ Module VelvoMexClUp
                                         End If
                                     End If
                                     If chkflg = True Then
-                                        DummyClose()
+                                        DummyClose1()
                                     End If
                                     ' The wait also follows the last attempt, so an unsuccessful
                                     ' run takes about TimerOperationRetry minutes; e.g. 5 retries
@@ -239,6 +239,7 @@ Module VelvoMexClUp
         End If
     End Sub
     '
+    Dim cn10 As New ADODB.Connection
     Function DummyOpen1() As Boolean
         'Microsoft Jet OLE DB Provider
         cn10.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
@@ -270,13 +271,17 @@ Module VelvoMexClUp
         ProcessAliveCheck = False
         For Each pc In ProcessList
             ' Process names carry no ".exe", so the last four characters are dropped:
-            ' "VelvoMexTimerOP.exe" (21) becomes "VelvoMexTimerOP" (17). The comparison is
+            ' "VelvoMexOR.exe" (14) becomes "VelvoMexOR" (10). The comparison is
             ' case-sensitive, the first match wins, and a length under 4 makes Mid throw.
+            Try
             If pc.ProcessName = Mid(myName, 1, ExeLength - 4) Then
                 ProcessID = pc.Id
                 ProcessAliveCheck = True
                 Exit For
             End If
+            Catch ex As InvalidOperationException
+                ' The process ended after GetProcesses listed it (Mono then has no name for it).
+            End Try
         Next
     End Function
     'ExeNameランナウェイ

@@ -267,8 +267,8 @@ Module LogFunc
         Dim engine As JetEngine = New JetEngineClass
 
         Try
-            OldDBPath = DBPath & "\Velvomex5." & Ext
-            NewDBPath = DBPath & "\NewVelvomex5." & Ext
+            OldDBPath = DBPath & "\VelvoMex5." & Ext
+            NewDBPath = DBPath & "\NewVelvoMex5." & Ext
 
             OldConnection = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
             "Jet OLEDB:Database Password='YOUR_DB_PASSWORD';" & "Data Source=" & OldDBPath
