@@ -4,6 +4,7 @@
 '   Using m As New Menu : the start as Sub Main runs it (StartCheck), the admin logged in through FormLogin, then
 '                    FormMenu shown (m.Form); Dispose closes it and lets the lock go. Drive m.Form's buttons with
 '                    PerformClick inside a MsgBoxAnswer for the boxes and dialogs they open.
+'   SaveControl()    : writes the global ControlInfo back (e.g. ModeStatue = False, offline, for the guarded jobs).
 '   Forms            : the program's default form instances (My.Forms of VelvoMexMng), as its code calls them.
 Imports System.IO
 Imports Xunit
@@ -39,6 +40,12 @@ Friend Module MngFixture
             Return a.Shown
         End Using
     End Function
+
+    Sub SaveControl()
+        Assert.True(DBOpen(cn1, "VelvoMex1", "t6"))
+        ControlWrite(ControlInfo)
+        Assert.True(DBClose(cn1, "t7"))
+    End Sub
 
     Function Rows(db As String, table As String, Optional where As String = "") As Integer
         Assert.True(DBOpen(cn2, db, "t3"))

@@ -74,9 +74,7 @@ Public Class StartTests
         NewDb()
         ControlInfoReadAgain(ControlInfo)
         ControlInfo.LisenseInfo3 = "7284"
-        Assert.True(DBOpen(cn1, "VelvoMex1", "t"))
-        ControlWrite(ControlInfo)
-        Assert.True(DBClose(cn1, "t"))
+        SaveControl()
         Using a As New MsgBoxAnswer("OK")
             Assert.False(Global.VelvoMexMng.VelvoMexMng.StartCheck())
             Assert.Equal({Msg82}, a.Shown)
