@@ -837,13 +837,13 @@ Public Class VelvoMexReadDetail
                         .LogWk(2) = .ReadDataInfoTBL(ReadTarget).Subject
                         ' For logging, the count argument matches the number of LogWk slots filled
                         ' before the call.
-                        If Sw Then
+                        If Not Sw Then
                             .LogSelectInsert(.UserInfo.UID, .UserInfo.Name, 16, "4004", 2, .LogWk, "4104")
                         Else
                             .LogWk(3) = ""
                             If .ResAttachCount > 0 Then
                                 For j = 1 To .ResAttachCount
-                                    .LogWk(3) = .LogWk(3) & .ResAttachPath(i).Name
+                                    .LogWk(3) = .LogWk(3) & .ResAttachPath(j).Name
                                     If j <> .ResAttachCount Then
                                         .LogWk(3) = .LogWk(3) & ", "
                                     End If
