@@ -573,7 +573,7 @@ Public Class VelvoMexReadDetail
                 ButtonOnOff(False)
                 Exit Sub
             End If
-            If EMsg <> "" And EMsg = "0" Then
+            If EMsg <> "" And EMsg <> "0" Then
                 Select Case EMsg
                     Case "2010"
                         Session("EMsg") = (Session("Msg2010") & "(" & "4027" & ")")
@@ -746,7 +746,7 @@ Public Class VelvoMexReadDetail
                         '返信情報更新処理
                         'CALL 返信添付ファイル削除処理
 
-                        If .ResponseInfoWk.ResponseAttachCount > 0 AndAlso Not FileStoreToTemp(Dir) Then
+                        If .ResAttachCount > 0 AndAlso Not FileStoreToTemp(Dir) Then
                             .DeleteDirectory(Dir)
                             If Not .DBClose(.cn3) Then
                                 Session("EMsg") = (Session("Msg3012") & "(" & "4018" & ")")

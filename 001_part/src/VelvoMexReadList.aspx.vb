@@ -348,8 +348,7 @@ Partial Public Class VelvoMexReadList
 
             Loop While flg = True
 
-            ' Only Session("SendInfo") is written here.
-            Session("SendInfo") = .ReadDataInfoTBL
+            Session("ReceiveInfo") = .ReadDataInfoTBL
         End With
 
     End Sub

@@ -69,10 +69,10 @@ Public Class ReadTests
 
     ' A notice from the admin to uid, as SendProcess writes it: DataInfo, then S/RAttachFile rows and
     ' their files under SAttachSave\DataNo and RAttachSave\DataNo, then the AddresseeInfo row.
-    Private Function Send(uid As String, subject As String, Optional flag As Integer = 2, Optional sread As Integer = -1, Optional eread As Integer = 10, Optional withFiles As Boolean = True) As Integer
-        Dim key = subject & "_000000"
+    Private Function Send(uid As String, subject As String, Optional flag As Integer = 2, Optional sread As Integer = -1, Optional eread As Integer = 10, Optional withFiles As Boolean = True, Optional from As String = "000000") As Integer
+        Dim key = subject & "_" & from
         W.Sql("VelvoMex3", "INSERT INTO DataInfo (Subject, UID, Name, SenderName, SendingDate, Message, SRead, ERead, WarnningDate, ResPonseFlag, AttachCount, RAtachCount, DelMark, InfiniteRead, ReReadK, NonSave, MailRequest, MailNotice) values('" &
-              subject & "', '000000', 'InitialAdmin', 'InitialAdmin', '" & Format(Now) & "', 'text of " & subject & "', '" & Format(Today.AddDays(sread)) & "', '" & Format(Today.AddDays(eread)) & "', '" &
+              subject & "', '" & from & "', 'InitialAdmin', 'InitialAdmin', '" & Format(Now) & "', 'text of " & subject & "', '" & Format(Today.AddDays(sread)) & "', '" & Format(Today.AddDays(eread)) & "', '" &
               Format(Today.AddDays(eread - 5)) & "', " & flag & ", " & If(withFiles, "1, 1", "0, 0") & ", FALSE, FALSE, '" & key & "', FALSE, TRUE, TRUE)")
         Dim no = N("VelvoMex3", "SELECT DataNo FROM DataInfo WHERE ReReadK = '" & key & "'")
         If withFiles Then
@@ -122,5 +122,85 @@ Public Class ReadTests
         list = Post(c, detail, "ButtonOK", {})
         Assert.Equal("/VelvoMexReadList.aspx", list.Url)
         Assert.Contains("返信済", list.Html)
+    End Sub
+    <Fact>
+    Sub ListShowsOpenNoticesSortThenOpen()
+        W.Sql("VelvoMex1", "UPDATE ControlInfo SET ExpireDateDisp = TRUE")
+        AddUser("100002")
+        Send("100002", "S-c", eread:=20)
+        Send("100002", "S-a", eread:=3)
+        Send("100002", "S-b", eread:=-1)
+        Send("100002", "S-later", sread:=1)
+        Send("000000", "S-own", from:="100002")
+        Dim c = W.Client()
+        LogIn(c, "100002")
+        Assert.Contains("S-own", [Get](c, "VelvoMexSendList.aspx").Html)
+        Dim list = [Get](c, "VelvoMexReadList.aspx")
+        ' Not yet open: left out. Expired and unread: shown (ExpireDateDisp), first by end date.
+        Assert.DoesNotContain("S-later", list.Html)
+        Assert.Matches("(?s)S-b.*期限切れ.*S-a.*S-c", list.Html)
+        Assert.Contains("Msg3059", Open(c, list, 0).Html)
+
+        list = Post(c, list, "ButtonSort", {"RBLSort", "0", "RBLOrder", "0"})
+        Assert.Matches("(?s)S-c.*S-b.*S-a", list.Html)
+        Assert.Contains("text of S-c", Open(c, list, 0).Html)
+        ' The sorted list stays the received one: the sent list (back in the browser) still opens.
+        Assert.Contains("S-own", [Get](c, "VelvoMexSendList.aspx").Html)
+    End Sub
+
+    <Fact>
+    Sub ReplaceAnEarlierReplyWithoutFiles()
+        ' An earlier reply with text alone (as made when ResAttachNeed is not "Y"), the notice read.
+        AddUser("100003")
+        Dim no = Send("100003", "Notice3", withFiles:=False)
+        W.Sql("VelvoMex4", "UPDATE AddresseeInfo SET ReadMark = TRUE WHERE DataNo = " & no)
+        W.Sql("VelvoMex4", "INSERT INTO ResponseInfo (DataNo, UID, Name, ResponseDate, ResponseMessage, ResponseAttachCount, MailRequest_Reserve, ConfirmFlag_Reserve) values(" &
+              no & ", '100003', 'Reader100003', '" & Format(Now) & "', 'old answer', 0, FALSE, FALSE)")
+        Dim c = W.Client()
+        LogIn(c, "100003")
+        Dim detail = Open(c, [Get](c, "VelvoMexReadList.aspx"), 0)
+        Assert.Contains("old answer", detail.Html)
+        detail = Post(c, detail, "ButtonResAttach", {}, "new.txt")
+        Assert.Contains("Msg3050", Post(c, detail, "ButtonResponse", {"txtResponse", "new answer"}).Html)
+
+        Assert.Equal(1, N("VelvoMex4", "SELECT COUNT(*) FROM ResponseInfo WHERE DataNo = " & no))
+        Dim resNo = N("VelvoMex4", "SELECT ResponseNo FROM ResponseInfo WHERE DataNo = " & no)
+        Assert.Equal("new answer", W.Sql("VelvoMex4", "SELECT ResponseMessage FROM ResponseInfo WHERE ResponseNo = " & resNo))
+        Assert.Equal("reply new.txt", File.ReadAllText(Path.Combine(W.DBPath, "ResAttachFile", resNo.ToString(), "new.txt")))
+    End Sub
+
+    <Fact>
+    Sub ReplyRefusals()
+        AddUser("100004")
+        Dim simple = Send("100004", "Simple", flag:=1, withFiles:=False)
+        Send("100004", "WithFile", eread:=11)
+        Dim c = W.Client()
+        LogIn(c, "100004")
+        Dim list = [Get](c, "VelvoMexReadList.aspx")
+        ' A simple reply needs text (3051); a reply by file needs a file (3053, ResAttachNeed "Y").
+        Dim detail = Open(c, list, 0)
+        Assert.Contains("Msg3051", Post(c, detail, "ButtonResponse", {"txtResponse", ""}).Html)
+        list = Post(c, detail, "ButtonReturn", {})
+        detail = Open(c, list, 1)
+        Assert.Contains("Msg3053", Post(c, detail, "ButtonResponse", {"txtResponse", "text"}).Html)
+        ' The requester has left (3060).
+        W.Sql("VelvoMex2", "UPDATE UserInfo SET CloseMark = TRUE WHERE UID = '000000'")
+        Try
+            list = Post(c, detail, "ButtonReturn", {})
+            Assert.Contains("Msg3060", Post(c, Open(c, list, 0), "ButtonResponse", {"txtResponse", "text"}).Html)
+        Finally
+            W.Sql("VelvoMex2", "UPDATE UserInfo SET CloseMark = FALSE WHERE UID = '000000'")
+        End Try
+        Assert.Equal(0, N("VelvoMex4", "SELECT COUNT(*) FROM ResponseInfo WHERE UID = '100004'"))
+
+        ' The requester cannot be read: the reply stops at the error page, nothing is stored.
+        Dim detail2 = Open(c, Post(c, detail, "ButtonOK", {}), 0)
+        W.Sql("VelvoMex2", "ALTER TABLE UserInfo RENAME TO UserInfoAway")
+        Try
+            Assert.Equal("/OtherError.aspx", Post(c, detail2, "ButtonResponse", {"txtResponse", "text"}).Url)
+        Finally
+            W.Sql("VelvoMex2", "ALTER TABLE UserInfoAway RENAME TO UserInfo")
+        End Try
+        Assert.Equal(0, N("VelvoMex4", "SELECT COUNT(*) FROM ResponseInfo WHERE UID = '100004'"))
     End Sub
 End Class
