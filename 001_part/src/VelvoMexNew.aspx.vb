@@ -1065,7 +1065,7 @@ Partial Public Class VelvoMexNew
                 '  LogWk(3) = 宛先1,宛先2 (配列の数だけ繰り返し) 
                 '  LogWk(4) = 添付ファイル1,添付ファイル2,･･･ (配列の数だけ繰り返し) 
                 '  LogWk(5) = 返信添付ファイル1,返信添付ファイル2,･･･ (配列の数だけ繰り返し) 
-                .LogWk(1) = .DataInfoPickUp.DataNo.ToString
+                .LogWk(1) = .DataInfoPickWk.DataNo.ToString
                 .LogWk(2) = .DataInfoPickUp.Subject
                 .LogWk(3) = ""
                 For Sweep = 1 To .AddresseeEditCount

@@ -480,7 +480,7 @@ Partial Class VelvoMexSendDetail
                     For i = 1 To .ResponseInfoCount
                         If (.ResponseInfoTBL(i).UID = UID) Then
                             If (.ResponseInfoTBL(i).ResponseAttachCount > 0) Then
-                                For j = 1 To .ResponseInfoTBL(i).ResponseAttachCount
+                                For j = 1 To .ResponseAttachFileCount
                                     ' Reply attachments are matched to the response by ResponseNo.
                                     If (.ResponseAttachFileTBL(j).ResponseNo = .ResponseInfoTBL(i).ResponseNo) Then
                                         DDLSave.Items.Add(.ResponseAttachFileTBL(j).FName)
@@ -672,7 +672,7 @@ Partial Class VelvoMexSendDetail
 
     End Sub
 
-    Protected Sub ButtonClose_Click(sender As Object, e As EventArgs)
+    Protected Sub ButtonClose_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
 
         txtMsg.Visible = False
         ButtonClose.Visible = False
