@@ -48,13 +48,15 @@ Public Class ReadTests
         Return Answer(c.PostAsync(W.BaseUrl & p.Url.TrimStart("/"c), body).Result)
     End Function
 
-    ' Clicks the "Detail" button of list row n (a GridView ButtonField posts back through the grid).
-    Private Function Open(c As HttpClient, list As Page, n As Integer) As Page
-        Return Post(c, list, Nothing, {"__EVENTTARGET", "ctl00$CPH$GV", "__EVENTARGUMENT", "Detail$" & n})
+    ' Clicks a grid button (a ButtonField posts back through the grid) in the row that shows rowText.
+    Private Function Click(c As HttpClient, p As Page, rowText As String, command As String) As Page
+        Dim row = Regex.Matches(p.Html, "<tr.*?</tr>", RegexOptions.Singleline).Cast(Of Match)().First(Function(r) r.Value.Contains(rowText)).Value
+        Dim m = Regex.Match(Net.WebUtility.HtmlDecode(row), "__doPostBack\('([^']*)','(" & command & "\$\d+)'\)")
+        Return Post(c, p, Nothing, {"__EVENTTARGET", m.Groups(1).Value, "__EVENTARGUMENT", m.Groups(2).Value})
     End Function
 
     Private Function LogIn(c As HttpClient, uid As String) As Page
-        Return Post(c, [Get](c, ""), "ButtonLogin", {"txtUID", uid, "txtPWD", "pw" & uid})
+        Return Post(c, [Get](c, ""), "ButtonLogin", {"txtUID", uid, "txtPWD", If(uid = "000000", "VelvoMex", "pw" & uid)})
     End Function
 
     Private Function N(db As String, sql As String) As Integer
@@ -95,7 +97,7 @@ Public Class ReadTests
         Dim list = [Get](c, "VelvoMexReadList.aspx")
         Assert.Contains("Notice1", list.Html)
 
-        Dim detail = Open(c, list, 0)
+        Dim detail = Click(c, list, "Notice1", "Detail")
         Assert.Equal("/VelvoMexReadDetail.aspx", detail.Url)
         Assert.Contains("text of Notice1", detail.Html)
         Assert.Equal(1, N("VelvoMex4", "SELECT COUNT(*) FROM AddresseeInfo WHERE DataNo = " & no & " AND ReadMark = TRUE"))
@@ -122,6 +124,14 @@ Public Class ReadTests
         list = Post(c, detail, "ButtonOK", {})
         Assert.Equal("/VelvoMexReadList.aspx", list.Url)
         Assert.Contains("返信済", list.Html)
+
+        ' The sender's detail shows the read and the reply, its text and its file.
+        Dim sender = W.Client()
+        LogIn(sender, "000000")
+        Dim sent = Click(sender, [Get](sender, "VelvoMexSendList.aspx"), "Notice1", "DetailDisp")
+        Assert.Matches("(?s)Reader100001.*" & Today.Year, sent.Html)
+        Assert.Contains("my answer", Click(sender, sent, "Reader100001", "Message").Html)
+        Assert.Contains("answer.txt", Click(sender, sent, "Reader100001", "ResSave").Html)
     End Sub
     <Fact>
     Sub ListShowsOpenNoticesSortThenOpen()
@@ -139,11 +149,11 @@ Public Class ReadTests
         ' Not yet open: left out. Expired and unread: shown (ExpireDateDisp), first by end date.
         Assert.DoesNotContain("S-later", list.Html)
         Assert.Matches("(?s)S-b.*期限切れ.*S-a.*S-c", list.Html)
-        Assert.Contains("Msg3059", Open(c, list, 0).Html)
+        Assert.Contains("Msg3059", Click(c, list, "S-b", "Detail").Html)
 
         list = Post(c, list, "ButtonSort", {"RBLSort", "0", "RBLOrder", "0"})
         Assert.Matches("(?s)S-c.*S-b.*S-a", list.Html)
-        Assert.Contains("text of S-c", Open(c, list, 0).Html)
+        Assert.Contains("text of S-c", Click(c, list, "S-c", "Detail").Html)
         ' The sorted list stays the received one: the sent list (back in the browser) still opens.
         Assert.Contains("S-own", [Get](c, "VelvoMexSendList.aspx").Html)
     End Sub
@@ -158,7 +168,7 @@ Public Class ReadTests
               no & ", '100003', 'Reader100003', '" & Format(Now) & "', 'old answer', 0, FALSE, FALSE)")
         Dim c = W.Client()
         LogIn(c, "100003")
-        Dim detail = Open(c, [Get](c, "VelvoMexReadList.aspx"), 0)
+        Dim detail = Click(c, [Get](c, "VelvoMexReadList.aspx"), "Notice3", "Detail")
         Assert.Contains("old answer", detail.Html)
         detail = Post(c, detail, "ButtonResAttach", {}, "new.txt")
         Assert.Contains("Msg3050", Post(c, detail, "ButtonResponse", {"txtResponse", "new answer"}).Html)
@@ -172,32 +182,32 @@ Public Class ReadTests
     <Fact>
     Sub ReplyRefusals()
         AddUser("100004")
-        Dim simple = Send("100004", "Simple", flag:=1, withFiles:=False)
+        Send("100004", "Simple", flag:=1, withFiles:=False)
         Send("100004", "WithFile", eread:=11)
         Dim c = W.Client()
         LogIn(c, "100004")
-        Dim list = [Get](c, "VelvoMexReadList.aspx")
         ' A simple reply needs text (3051); a reply by file needs a file (3053, ResAttachNeed "Y").
-        Dim detail = Open(c, list, 0)
-        Assert.Contains("Msg3051", Post(c, detail, "ButtonResponse", {"txtResponse", ""}).Html)
-        list = Post(c, detail, "ButtonReturn", {})
-        detail = Open(c, list, 1)
-        Assert.Contains("Msg3053", Post(c, detail, "ButtonResponse", {"txtResponse", "text"}).Html)
+        Dim detail = Click(c, [Get](c, "VelvoMexReadList.aspx"), "Simple", "Detail")
+        detail = Post(c, detail, "ButtonResponse", {"txtResponse", ""})
+        Assert.Contains("Msg3051", detail.Html)
+        detail = Click(c, Post(c, Post(c, detail, "ButtonOK", {}), "ButtonReturn", {}), "WithFile", "Detail")
+        detail = Post(c, detail, "ButtonResponse", {"txtResponse", "text"})
+        Assert.Contains("Msg3053", detail.Html)
         ' The requester has left (3060).
         W.Sql("VelvoMex2", "UPDATE UserInfo SET CloseMark = TRUE WHERE UID = '000000'")
         Try
-            list = Post(c, detail, "ButtonReturn", {})
-            Assert.Contains("Msg3060", Post(c, Open(c, list, 0), "ButtonResponse", {"txtResponse", "text"}).Html)
+            detail = Post(c, Post(c, detail, "ButtonOK", {}), "ButtonResponse", {"txtResponse", "text"})
+            Assert.Contains("Msg3060", detail.Html)
         Finally
             W.Sql("VelvoMex2", "UPDATE UserInfo SET CloseMark = FALSE WHERE UID = '000000'")
         End Try
         Assert.Equal(0, N("VelvoMex4", "SELECT COUNT(*) FROM ResponseInfo WHERE UID = '100004'"))
 
         ' The requester cannot be read: the reply stops at the error page, nothing is stored.
-        Dim detail2 = Open(c, Post(c, detail, "ButtonOK", {}), 0)
+        detail = Post(c, detail, "ButtonOK", {})
         W.Sql("VelvoMex2", "ALTER TABLE UserInfo RENAME TO UserInfoAway")
         Try
-            Assert.Equal("/OtherError.aspx", Post(c, detail2, "ButtonResponse", {"txtResponse", "text"}).Url)
+            Assert.Equal("/OtherError.aspx", Post(c, detail, "ButtonResponse", {"txtResponse", "text"}).Url)
         Finally
             W.Sql("VelvoMex2", "ALTER TABLE UserInfoAway RENAME TO UserInfo")
         End Try
