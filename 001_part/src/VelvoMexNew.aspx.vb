@@ -892,8 +892,7 @@ Partial Public Class VelvoMexNew
                 ' OtherError.aspx, logs the user out and redirects, so the rest of the method does
                 ' not run.
                 If .DBOpen(.cn3, "VelvoMex3") = False Then
-                    ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                    ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                    ErrorSweep(Key)
                     Session("EMsg") = Session("Msg3001") & "(" & "3028" & ")"
                     .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                     '<<その他画面表示>>
@@ -914,8 +913,7 @@ Partial Public Class VelvoMexNew
                 Dim ReReadCondition As String = "ReReadK = '" & Replace(.DataInfoPickUp.Key, "'", "''") & "'"
                 .DataInfoReRead(.cn3, .cmd3, .dr3, .DataInfoPickWk, ReReadKey, ReReadCondition, EMsg)
                 If EMsg <> "" Then
-                    ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                    ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                    ErrorSweep(Key)
                     Session("EMsg") = Session("Msg3003") & "(" & "3028" & ")"
                     .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                     '<<その他画面表示>>
@@ -927,8 +925,7 @@ Partial Public Class VelvoMexNew
                         .SAttachFileWk.FName = .SAttachPath(Sweep).Name
                         .AttachFileWrite(.cn3, .cmd3, .dr3, .SAttachFileWk, "SAttachFile", EMsg)
                         If EMsg <> "" Then
-                            ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                            ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                            ErrorSweep(Key)
                             Session("EMsg") = Session("Msg3031") & "(" & "3028" & ")"
                             .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                             '<<その他画面表示>>
@@ -947,8 +944,7 @@ Partial Public Class VelvoMexNew
                         .RAttachFileWk.FName = .RAttachPath(Sweep).Name
                         .AttachFileWrite(.cn3, .cmd3, .dr3, .RAttachFileWk, "RAttachFile", EMsg)
                         If EMsg <> "" Then
-                            ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                            ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                            ErrorSweep(Key)
                             Session("EMsg") = Session("Msg3032") & "(" & "3028" & ")"
                             .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                             '<<その他画面表示>>
@@ -959,8 +955,7 @@ Partial Public Class VelvoMexNew
                     .CopyDirectory(TmpDir, Session("DBPath") & "\RAttachSave\" & .RAttachFileWk.DataNo.ToString)
                 End If
                 If .DBOpen(.cn5, "VelvoMex4") = False Then
-                    ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                    ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                    ErrorSweep(Key)
                     Session("EMsg") = Session("Msg3033") & "(" & "3028" & ")"
                     .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                     '<<その他画面表示>>
@@ -975,8 +970,7 @@ Partial Public Class VelvoMexNew
                 If .ControlInfo.MailNotice Then
                     If .DBOpen(.cn6, "VelvoMex8") = False Then
                         .DBClose(.cn6)
-                        ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                        ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                        ErrorSweep(Key)
                         Session("EMsg") = Session("Msg3056") & "(" & "3105" & ")"
                         .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                         '<<その他画面表示>>
@@ -989,8 +983,7 @@ Partial Public Class VelvoMexNew
                     .AddresseeInfoWk.SCode = .AddresseeEditTBL(Sweep).SCode
                     .AddresseeInfoWrite(.cn5, .cmd5, .dr5, .AddresseeInfoWk, EMsg)
                     If EMsg <> "" Then
-                        ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                        ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                        ErrorSweep(Key)
                         Session("EMsg") = Session("Msg3036") & "(" & "3028" & ")"
                         .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                         '<<その他画面表示>>
@@ -1019,8 +1012,7 @@ Partial Public Class VelvoMexNew
                             .MailSendValues(.MailRequest_Data, RecordValues)
                             If .RecordInsert(.cn6, .cmd6, .dr6, "VelvoMex8", "MailQueue", RecordFields, RecordValues) = False Then
                                 .DBClose(.cn6)
-                                ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                                ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                                ErrorSweep(Key)
                                 Session("EMsg") = Session("Msg3057") & "(" & "3105" & ")"
                                 .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                                 '<<その他画面表示>>
@@ -1033,8 +1025,7 @@ Partial Public Class VelvoMexNew
                 '<<メール送信領域ファイル閉>>
                 If .ControlInfo.MailNotice Then
                     If .DBClose(.cn6) = False Then
-                        ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                        ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                        ErrorSweep(Key)
                         Session("EMsg") = Session("Msg3058") & "(" & "3105" & ")"
                         .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                         '<<その他画面表示>>
@@ -1043,16 +1034,14 @@ Partial Public Class VelvoMexNew
                 End If
 
                 If .DBClose(.cn5) = False Then
-                    ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                    ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                    ErrorSweep(Key)
                     Session("EMsg") = Session("Msg3027") & "(" & "3028" & ")"
                     .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                     '<<その他画面表示>>
                     Response.Redirect("OtherError.aspx")
                 End If
                 If .DBClose(.cn3) = False Then
-                    ErrorSweep(Session("DBPath") & "\SAttachSave\" & Key)
-                    ErrorSweep(Session("DBPath") & "\RAttachSave\" & Key)
+                    ErrorSweep(Key)
                     Session("EMsg") = Session("Msg3004") & "(" & "3028" & ")"
                     .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, EMsg)
                     '<<その他画面表示>>

@@ -5,12 +5,10 @@ Imports Xunit
 
 ' The sender's pages through HTTP as a browser uses them: compose (addressees, a file), send, the sent
 ' list and detail; delete with the cancel mail; the refusals.
-Public Class SendTests
-    Implements IClassFixture(Of WebHost)
+Public MustInherit Class SendPages
+    Protected ReadOnly W As WebHost
 
-    Private ReadOnly W As WebHost
-
-    Public Sub New(host As WebHost)
+    Protected Sub New(host As WebHost)
         W = host
         If CInt(W.Sql("VelvoMex2", "SELECT COUNT(*) FROM UserInfo WHERE UID = 'u1'")) = 0 Then
             For Each u In {"u1", "u2"}
@@ -21,16 +19,16 @@ Public Class SendTests
         End If
     End Sub
 
-    Private Class Page
+    Protected Class Page
         Public Url As String
         Public Html As String
     End Class
 
-    Private Function Load(r As HttpResponseMessage) As Page
+    Protected Function Load(r As HttpResponseMessage) As Page
         Return New Page With {.Url = r.RequestMessage.RequestUri.AbsolutePath, .Html = r.Content.ReadAsStringAsync().Result}
     End Function
 
-    Private Function [Get](c As HttpClient, name As String) As Page
+    Protected Function [Get](c As HttpClient, name As String) As Page
         Return Load(c.GetAsync(W.BaseUrl & name).Result)
     End Function
 
@@ -41,7 +39,7 @@ Public Class SendTests
 
     ' The form as a browser sends it: hidden and text inputs, ticked boxes, chosen options, text areas;
     ' then the given fields (page control IDs, or full names with "$" or "__"), and the pressed button.
-    Private Function Form(p As Page, button As String, fields() As String) As List(Of KeyValuePair(Of String, String))
+    Protected Function Form(p As Page, button As String, fields() As String) As List(Of KeyValuePair(Of String, String))
         Dim f As New List(Of KeyValuePair(Of String, String))
         For Each m As Match In Regex.Matches(p.Html, "<input[^>]*>")
             Dim type = If(Attr(m.Value, "type"), "text"), name = Attr(m.Value, "name")
@@ -67,12 +65,12 @@ Public Class SendTests
         Return f
     End Function
 
-    Private Function Post(c As HttpClient, p As Page, button As String, ParamArray fields() As String) As Page
+    Protected Function Post(c As HttpClient, p As Page, button As String, ParamArray fields() As String) As Page
         Return Load(c.PostAsync(W.BaseUrl & p.Url.TrimStart("/"c), New FormUrlEncodedContent(Form(p, button, fields))).Result)
     End Function
 
     ' Posts the form as multipart with one file in the given file input.
-    Private Function Upload(c As HttpClient, p As Page, button As String, input As String, fileName As String, content As String) As Page
+    Protected Function Upload(c As HttpClient, p As Page, button As String, input As String, fileName As String, content As String) As Page
         Dim body As New MultipartFormDataContent()
         For Each kv In Form(p, button, {})
             body.Add(New StringContent(kv.Value), """" & kv.Key & """")
@@ -82,7 +80,7 @@ Public Class SendTests
     End Function
 
     ' The postback of a grid button (by its text) in the row whose text holds rowText.
-    Private Shared Function GridButton(p As Page, rowText As String, text As String) As String()
+    Protected Shared Function GridButton(p As Page, rowText As String, text As String) As String()
         For Each row As Match In Regex.Matches(p.Html, "<tr.*?</tr>", RegexOptions.Singleline)
             If Not row.Value.Contains(rowText) Then Continue For
             For Each m As Match In Regex.Matches(row.Value, "<input[^>]*>")
@@ -93,7 +91,7 @@ Public Class SendTests
         Throw New Exception("no " & text & " button in the row of " & rowText)
     End Function
 
-    Private Function LogIn(c As HttpClient) As Page
+    Protected Function LogIn(c As HttpClient) As Page
         W.Sql("VelvoMex6", "DELETE FROM UserWorkTable")
         Dim menu = Post(c, [Get](c, ""), "ButtonLogin", "txtUID", "000000", "txtPWD", "VelvoMex")
         Assert.Equal("/VelvoMexMenu.aspx", menu.Url)
@@ -101,7 +99,7 @@ Public Class SendTests
     End Function
 
     ' The compose page after log-in, the sent list and ButtonNew.
-    Private Function Compose(c As HttpClient) As Page
+    Protected Function Compose(c As HttpClient) As Page
         LogIn(c)
         Dim page = Post(c, [Get](c, "VelvoMexSendList.aspx"), "ButtonNew")
         Assert.Equal("/VelvoMexNew.aspx", page.Url)
@@ -109,7 +107,7 @@ Public Class SendTests
     End Function
 
     ' Chooses the given users of section 0000 on the addressee page and comes back to compose.
-    Private Function Choose(c As HttpClient, page As Page, names() As String, ParamArray fields() As String) As Page
+    Protected Function Choose(c As HttpClient, page As Page, names() As String, ParamArray fields() As String) As Page
         page = Post(c, page, "ButtonAddressee", fields)
         Assert.Equal("/VelvoMexAddressee.aspx", page.Url)
         page = Post(c, page, "ButtonSection", "DDLSection", "0000")
@@ -123,36 +121,48 @@ Public Class SendTests
         Return page
     End Function
 
-    ' Composes and sends a notice with subject to u1 and u2, with one file, mail notice on.
-    Private Function Send(c As HttpClient, subject As String) As Page
+    ' Composes and sends a notice with subject to u1 and u2, with a file (large enough to be buffered on disk)
+    ' and a reply template, reply by file, mail notice on.
+    Protected Function Send(c As HttpClient, subject As String) As Page
         Dim page = Compose(c)
-        page = Choose(c, page, {"User-u1", "User-u2"}, "txtSubject", subject, "RBMailNotice", "0")
+        page = Choose(c, page, {"User-u1", "User-u2"}, "txtSubject", subject, "RBMailNotice", "0", "RBResponseMethod", "2")
         Assert.Contains(subject, page.Html)
-        page = Upload(c, page, "ButtonSAttach", "FileAttach", "a.txt", "hello " & subject)
+        page = Upload(c, page, "ButtonSAttach", "FileAttach", "a.txt", "hello " & subject & New String("x"c, 300000))
+        page = Upload(c, page, "ButtonRAttach", "FileRAttach", "t.txt", "template")
         Assert.Contains("a.txt", page.Html)
-        page = Post(c, page, "ButtonSend", "txtMessage", "body of " & subject)
-        Assert.Contains("Msg3030", page.Html)
-        Return page
+        Assert.Contains("t.txt", page.Html)
+        Return Post(c, page, "ButtonSend", "txtMessage", "body of " & subject)
     End Function
 
-    Private Function DataNo(subject As String) As Integer
+    Protected Function DataNo(subject As String) As Integer
         Return CInt(W.Sql("VelvoMex3", "SELECT DataNo FROM DataInfo WHERE Subject = '" & subject & "'"))
     End Function
+
+End Class
+
+Public Class SendTests
+    Inherits SendPages
+    Implements IClassFixture(Of WebHost)
+
+    Public Sub New(host As WebHost)
+        MyBase.New(host)
+    End Sub
 
     <Fact>
     Sub SendWithTwoAddresseesAndAFileThenListAndDetailShowIt()
         Dim c = W.Client()
         Dim page = Send(c, "Notice1")
+        Assert.Contains("Msg3030", page.Html)
         Dim no = DataNo("Notice1")
         Assert.Equal(2, CInt(W.Sql("VelvoMex4", "SELECT COUNT(*) FROM AddresseeInfo WHERE DataNo = " & no)))
         Assert.Equal(1, CInt(W.Sql("VelvoMex3", "SELECT COUNT(*) FROM SAttachFile WHERE DataNo = " & no & " AND FName = 'a.txt'")))
         Assert.Equal(2, CInt(W.Sql("VelvoMex8", "SELECT COUNT(*) FROM MailQueue WHERE DataNo = " & no & " AND Kind = '伝達情報送信'")))
-        Assert.Equal("hello Notice1", File.ReadAllText(Path.Combine(W.DBPath, "SAttachSave", no.ToString(), "a.txt")))
+        Assert.StartsWith("hello Notice1x", File.ReadAllText(Path.Combine(W.DBPath, "SAttachSave", no.ToString(), "a.txt")))
+        Assert.Equal("template", File.ReadAllText(Path.Combine(W.DBPath, "RAttachSave", no.ToString(), "t.txt")))
         Assert.Equal(no.ToString(), W.Sql("VelvoMex5", "SELECT LogData1 FROM LogFile WHERE LogCode = '3001' AND LogData2 = 'Notice1'"))
 
         ' Two replies, each with a file; u1 has read it.
         W.Sql("VelvoMex4", "UPDATE AddresseeInfo SET ReadMark = TRUE WHERE UID = 'u1' AND DataNo = " & no)
-        W.Sql("VelvoMex3", "UPDATE DataInfo SET ResPonseFlag = 2 WHERE DataNo = " & no)
         For Each u In {"u1", "u2"}
             W.Sql("VelvoMex4", "INSERT INTO ResponseInfo (DataNo, UID, Name, ResponseDate, ResponseMessage, ResponseAttachCount) VALUES (" & no & ", '" & u & "', 'User-" & u & "', '" & Format(Now) & "', 'reply of " & u & "', 1)")
             Dim rno = CInt(W.Sql("VelvoMex4", "SELECT ResponseNo FROM ResponseInfo WHERE UID = '" & u & "' AND DataNo = " & no))
@@ -192,6 +202,7 @@ Public Class SendTests
     Sub DeleteQueuesTheCancelMail()
         Dim c = W.Client()
         Dim page = Send(c, "Notice2")
+        Assert.Contains("Msg3030", page.Html)
         Dim no = DataNo("Notice2")
         page = Post(c, Post(c, page, "ButtonOK"), "ButtonReturn")
         page = Post(c, page, "", GridButton(page, "Notice2", "削除"))
@@ -231,5 +242,23 @@ Public Class SendTests
         Finally
             W.Sql("VelvoMex3", "DELETE FROM DataInfo WHERE Subject = 'eval'")
         End Try
+    End Sub
+End Class
+
+' A send whose database write fails leaves its DB locked in the host, so it has a host of its own.
+Public Class SendFailureTests
+    Inherits SendPages
+    Implements IClassFixture(Of WebHost)
+
+    Public Sub New(host As WebHost)
+        MyBase.New(host)
+    End Sub
+
+    <Fact>
+    Sub FailedSendRemovesItsUploadFolder()
+        Dim keys = Function() Directory.GetDirectories(Path.Combine(W.DBPath, "SAttachSave"), "*_000000").Length
+        W.Sql("VelvoMex4", "ALTER TABLE AddresseeInfo RENAME TO AddresseeInfoX")
+        Assert.Equal("/OtherError.aspx", Send(W.Client(), "Notice3").Url)
+        Assert.Equal(0, keys())
     End Sub
 End Class

@@ -19,7 +19,10 @@ Public Class WebHost
         Do Until File.Exists(Path.Combine(Repo, "VelvoMex.sln"))
             Repo = Path.GetDirectoryName(Repo.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        DBPath = TestDb.Make()
+        ' TestDb.Make runs 007's forms and modules, whose state is shared: one fixture at a time.
+        SyncLock GetType(WebHost)
+            DBPath = TestDb.Make()
+        End SyncLock
 
         Dim web = Path.Combine(Root, "web")
         CopyTree(Path.Combine(Repo, "001_part", "web"), web)
