@@ -22,6 +22,7 @@ Partial Public Class VelvoMexWebVersionLoginForUser
                 Response.Redirect("OtherError.aspx")
             End If
             Session("ControlInfo") = .ControlInfo
+            HyperLinkSelfEntry.Visible = .ControlInfo.SelfEntry
 
             '運転状態確認
             .OnlineCheck()
@@ -30,19 +31,17 @@ Partial Public Class VelvoMexWebVersionLoginForUser
         txtUID.Focus()
     End Sub
 
-    Protected Sub ButtonLogin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonLogin.Click
+    ' ユーザ情報取得(ユーザIDなし・該当なし・脱会はメッセージを出してFalse)
+    Private Function UserFind(ByVal UID As String) As Boolean
         Dim Rcode As String = ""
-        Dim UID As String
 
         lblMsg.Text = ""
-        UID = txtUID.Text
         If UID = "" Then
             lblMsg.Text = Session("Msg2001")
-            Exit Sub
+            Return False
         End If
 
         With Master
-            'ユーザ情報取得
             .SelfUserInfoGet(.cn2, .cmd2, .dr2, UID, .UserInfo, Rcode)
             If Rcode <> "" Then
                 Select Case Rcode
@@ -51,7 +50,7 @@ Partial Public Class VelvoMexWebVersionLoginForUser
                         .UserInfoClose(.cn2, Rcode)
                         If Rcode = "" Then
                             lblMsg.Text = Session("Msg2008")
-                            Exit Sub
+                            Return False
                         End If
                         Session("EMsg") = Session("Msg2013") & "(" & "2055" & ")"
                     Case "2010"
@@ -68,8 +67,22 @@ Partial Public Class VelvoMexWebVersionLoginForUser
             ' 脱会したユーザはユーザIDなしと同じに扱う
             If .UserInfo.CloseMark Then
                 lblMsg.Text = Session("Msg2008")
-                Exit Sub
+                Return False
             End If
+        End With
+        Return True
+    End Function
+
+    Protected Sub ButtonLogin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonLogin.Click
+        Dim Rcode As String = ""
+        Dim UID As String
+
+        UID = txtUID.Text
+        If UserFind(UID) = False Then
+            Exit Sub
+        End If
+
+        With Master
             If .UserInfo.PWD <> txtPWD.Text Then
                 lblMsg.Text = Session("Msg2009")
                 Exit Sub
@@ -141,6 +154,43 @@ Partial Public Class VelvoMexWebVersionLoginForUser
         End With
 
         Response.Redirect("VelvoMexMenu.aspx")
+    End Sub
+
+    ' パスワード回復:質問と答えが合えばパスワードをメール送信
+    Protected Sub ButtonPWDSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonPWDSend.Click
+        Dim MailTo As String
+
+        If UserFind(txtUID.Text) = False Then
+            Exit Sub
+        End If
+
+        With Master
+            If .UserInfo.Question < 0 Or .UserInfo.Answer = "" Then
+                lblMsg.Text = Session("Msg2023")
+                Exit Sub
+            End If
+            If .UserInfo.Question <> CInt(DDLQuestion.SelectedValue) Or .UserInfo.Answer <> txtAnswer.Text Then
+                lblMsg.Text = Session("Msg2004")
+                Exit Sub
+            End If
+            MailTo = .UserInfo.DAddr
+            If MailTo = "" Then
+                MailTo = .UserInfo.RAddr
+            End If
+            If MailTo = "" Then
+                lblMsg.Text = Session("Msg2003")
+                Exit Sub
+            End If
+            If .ControlInfo.SMTPServer = "" Or .ControlInfo.SenderAddr = "" Then
+                lblMsg.Text = Session("Msg2024")
+                Exit Sub
+            End If
+            If .MailSend(.ControlInfo, MailTo, Session("RecoverSubject"), Session("RecoverContentsHeader1") & .UserInfo.PWD & Session("RecoverContentsHeader2")) Then
+                lblMsg.Text = Session("Msg2002")
+            Else
+                lblMsg.Text = Session("Msg2032")
+            End If
+        End With
     End Sub
 
 End Class

@@ -4,6 +4,7 @@
     <ul>
         <li><a href="VelvoMexSendList.aspx">送信一覧</a></li>
         <li><a href="VelvoMexReadList.aspx">受信一覧</a></li>
+        <li><a href="VelvoMexSelfInfo.aspx">ユーザ情報変更</a></li>
     </ul>
     <asp:Button ID="ButtonLogout" runat="server" Text="ログアウト" />
 </asp:Content>

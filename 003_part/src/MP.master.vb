@@ -1218,6 +1218,7 @@ Class MP
             Rcode = ""
             IndSecGet = True
         Else
+            WkBoolean = DBClose(cn)
             Rcode = "0"
             IndSecGet = True
         End If
