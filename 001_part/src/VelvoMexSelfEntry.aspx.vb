@@ -21,6 +21,8 @@ Partial Public Class VelvoMexSelfEntry
                 End Select
                 Response.Redirect("OtherError.aspx")
             End If
+            Session("ControlInfo") = .ControlInfo
+
             '運転状態確認
             .OnlineCheck()
             ' 自己登録しない設定の時はログイン画面へ

@@ -68,9 +68,11 @@ Public Class SelfServiceTests
 
         W.Sql("VelvoMex1", "UPDATE ControlInfo SET SelfEntry = TRUE, UserInfoDAddr = TRUE")
         Try
-            Assert.Contains("VelvoMexSelfEntry.aspx", [Get](c, "").Html)
+            ' Opened straight from a new browser too.
+            c = W.Client()
             Dim page = [Get](c, "VelvoMexSelfEntry.aspx")
             Assert.Contains("Orphan", page.Html)
+            Assert.Contains("VelvoMexSelfEntry.aspx", [Get](c, "").Html)
             ' A field the settings require (DAddr), the password typed again, a UID already there.
             Assert.Contains("Msg2025", Enter(c, page, "200001", "pw1", "pw1", "").Html)
             Assert.Contains("Msg2026", Enter(c, page, "200001", "pw1", "pw2", "u1@example.com").Html)
