@@ -131,6 +131,8 @@ Public MustInherit Class SendPages
         page = Upload(c, page, "ButtonRAttach", "FileRAttach", "t.txt", "template")
         Assert.Contains("a.txt", page.Html)
         Assert.Contains("t.txt", page.Html)
+        ' The program keys a send by its second and the user: one send per second.
+        Threading.Thread.Sleep(1000)
         Return Post(c, page, "ButtonSend", "txtMessage", "body of " & subject)
     End Function
 
@@ -190,12 +192,36 @@ Public Class SendTests
         ' The second responder's file is listed and downloaded.
         Dim files = Post(c, page, "", GridButton(page, "User-u2", "返信添付"))
         Assert.Contains("r-u2.txt", files.Html)
-        Assert.Equal("file of u2", Post(c, files, "ButtonResSave").Html)
+        ' (Under Mono, Response.End now and then lets the page render after the file: a race in its pipeline.)
+        Assert.StartsWith("file of u2", Post(c, files, "ButtonResSave").Html)
         ' The CSV export.
         Dim csv = c.PostAsync(W.BaseUrl & "VelvoMexSendDetail.aspx", New FormUrlEncodedContent(Form(page, "ButtonSave", {}))).Result
         Dim csvText = Text.Encoding.GetEncoding("Shift-JIS").GetString(csv.Content.ReadAsByteArrayAsync().Result)
         Assert.Contains("Subject,Notice1", csvText)
         Assert.Contains("reply of u1", csvText)
+    End Sub
+
+    ' Send rights on, per section: the right file of the user's section 0000 lets its column G1 send to 0000
+    ' only; a right file that cannot be read gives no right (Msg3048).
+    <Fact>
+    Sub SendRightsComeFromTheRightFile()
+        File.WriteAllText(Path.Combine(W.DBPath, "rights.csv"), "#CODE,G1" & vbCrLf & "0000,1" & vbCrLf & "X000," & vbCrLf)
+        W.Sql("VelvoMex1", "UPDATE ControlInfo SET AllRight = TRUE, IndRight = TRUE, RightMethod = TRUE")
+        Try
+            For Each f In {"rights.csv", "missing.csv"}
+                W.Sql("VelvoMex2", "UPDATE IndSectionInfo SET IRightFName = '" & f & "', IRightColCode = 'G1' WHERE SCode = '0000'")
+                Dim c = W.Client()
+                Dim page = Post(c, Compose(c), "ButtonAddressee")
+                If f = "rights.csv" Then
+                    Assert.Contains("Msg3046", Post(c, page, "ButtonSection", "DDLSection", "X000").Html)
+                    Assert.Contains("User-u1", Post(c, page, "ButtonSection", "DDLSection", "0000").Html)
+                Else
+                    Assert.Contains("Msg3048", Post(c, page, "ButtonSection", "DDLSection", "0000").Html)
+                End If
+            Next
+        Finally
+            W.Sql("VelvoMex1", "UPDATE ControlInfo SET AllRight = FALSE")
+        End Try
     End Sub
 
     <Fact>

@@ -3,8 +3,8 @@ Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
 
-' Makes the databases as VelvoMexInit does (tests/Shared TestDb), copies the web root with DBPath pointed
-' at them, and hosts it with 001_part/host.sh.
+' Makes the databases as VelvoMexInit does (tests/Shared TestDb), copies the web root with DBPath (and CSVPath,
+' the folder of right files) pointed at them, and hosts it with 001_part/host.sh.
 Public Class WebHost
     Implements IDisposable
 
@@ -27,7 +27,7 @@ Public Class WebHost
         Dim web = Path.Combine(Root, "web")
         CopyTree(Path.Combine(Repo, "001_part", "web"), web)
         Dim config = Path.Combine(web, "web.config")
-        File.WriteAllText(config, Regex.Replace(File.ReadAllText(config), "(key=""DBPath"" value="")[^""]*", "${1}" & DBPath))
+        File.WriteAllText(config, Regex.Replace(File.ReadAllText(config), "(key=""(?:DBPath|CSVPath)"" value="")[^""]*", "${1}" & DBPath))
 
         Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
         l.Start()
