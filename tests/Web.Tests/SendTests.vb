@@ -225,16 +225,23 @@ Public Class SendTests
     End Sub
 
     <Fact>
-    Sub DeleteQueuesTheCancelMail()
+    Sub SortThenDeleteQueuesTheCancelMail()
+        Assert.Contains("Msg3030", Send(W.Client(), "Notice2b").Html)
         Dim c = W.Client()
-        Dim page = Send(c, "Notice2")
-        Assert.Contains("Msg3030", page.Html)
-        Dim no = DataNo("Notice2")
+        Dim page = Send(c, "Notice2a")
+        Dim no = DataNo("Notice2a")
         page = Post(c, Post(c, page, "ButtonOK"), "ButtonReturn")
-        page = Post(c, page, "", GridButton(page, "Notice2", "削除"))
+        ' By subject, ascending, then descending.
+        page = Post(c, page, "ButtonSort", "RBLSort", "0", "RBLOrder", "1")
+        Assert.True(page.Html.IndexOf(">Notice2a<") < page.Html.IndexOf(">Notice2b<"))
+        page = Post(c, page, "ButtonSort", "RBLSort", "0", "RBLOrder", "0")
+        Assert.True(page.Html.IndexOf(">Notice2a<") > page.Html.IndexOf(">Notice2b<"))
+
+        page = Post(c, page, "", GridButton(page, ">Notice2a<", "削除"))
         page = Post(c, page, "ButtonDelete")
         Assert.Equal("/VelvoMexSendList.aspx", page.Url)
-        Assert.DoesNotContain("Notice2", page.Html)
+        Assert.DoesNotContain(">Notice2a<", page.Html)
+        Assert.Contains(">Notice2b<", page.Html)
         Assert.Equal(1, CInt(W.Sql("VelvoMex3", "SELECT COUNT(*) FROM DataInfo WHERE DelMark = TRUE AND DataNo = " & no)))
         Assert.Equal(2, CInt(W.Sql("VelvoMex8", "SELECT COUNT(*) FROM MailQueue WHERE DataNo = " & no & " AND Kind = '伝達情報取り消し'")))
     End Sub
