@@ -356,6 +356,245 @@ Partial Public Class FormMenu
 
 	End Sub
 
+	'   共通マスタ - セクション情報マスタ CSV追加登録処理
+	' Reads the file as ButtonSectionCSVALL does, but keeps the stored sections: a row whose code already stands in
+	' SectionInfo (Msg87) or whose code or upper code stands in IndSectionInfo (Msg92) is refused, and each upper code
+	' must stand in the file or in SectionInfo (Msg86).
+	Private Sub ButtonSectionCSVAppend_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonSectionCSVAppend.Click
+		Dim i As Integer
+		Dim j As Integer
+		Dim k As Integer
+		Dim FPath As String
+		Dim FileNo As Integer
+		Dim columns() As String
+		Dim sdata As String
+		Dim sMsg As String
+		Dim lRet As Boolean
+		Dim bBlank As Boolean
+		Dim Line As Integer
+		Dim recCount As Integer
+		Dim sQ As String
+		Dim sValues As String
+		Dim arcValues As String
+		Dim sFields As String
+		Dim arcFields As String
+
+		' Control情報の再取得
+		ControlInfoReadAgain(ControlInfo)
+		If ControlInfo.ModeStatue Then
+			MsgBox(Msg32, , Title1)
+			Exit Sub
+		End If
+
+		With OfdCSV
+			.Title = "セクション情報CSVファイル追加登録"
+			.FileName = ""
+			.InitialDirectory = CSVPath
+			If Not .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+				Exit Sub
+			End If
+			FPath = .FileName
+		End With
+
+		lRet = True
+		sMsg = ""
+		Line = 0
+		SectionCSVCnt = 0
+		FileNo = FreeFile()
+		sdata = ""
+		Try
+			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+			System.Windows.Forms.Application.DoEvents()
+
+			FileOpen(FileNo, FPath, OpenMode.Input)
+			Do While Not EOF(FileNo) And sMsg = ""
+				sdata = LineInput(FileNo)
+				Line = Line + 1
+				If Not sdata = "" Then
+					columns = Split(sdata, ",")
+					If lRet = False Then
+						' 先頭7項目が空白の行は読み飛ばす
+						bBlank = True
+						For k = 1 To columns.Length
+							If Not columns(k - 1) = "" And k < 8 Then
+								bBlank = False
+								Exit For
+							End If
+						Next k
+						If bBlank = False Then
+							If columns.Length < 8 Then
+								sMsg = Msg84
+								Exit Do
+							End If
+							SectionCSVCnt = SectionCSVCnt + 1
+							ReDim Preserve SectionCSV(SectionCSVCnt)
+							With SectionCSV(SectionCSVCnt)
+								.SCode = Mid(columns(0), 1, 20)
+								.ECode = Mid(columns(1), 1, 20)
+								.Name = Mid(columns(2), 1, 255)
+								.NRightFName = columns(3)
+								.NRightColCode = Mid(columns(4), 1, 20)
+								.IRightFName = columns(5)
+								.IRightColCode = Mid(columns(6), 1, 20)
+								.Ldata = sdata
+								.LNo = Line
+								If Not RightFileCheck(.NRightFName, .NRightColCode, .IRightFName, .IRightColCode) Then
+									sMsg = Msg214
+								ElseIf .Name = "" Then
+									sMsg = Msg203
+								ElseIf Not NullCheck(.ECode, Line, sdata) Then
+									FileClose(FileNo)
+									Exit Sub
+								ElseIf Not columns(3) = "" And columns(4) = "" Or Not columns(5) = "" And columns(6) = "" Then
+									sMsg = Msg98
+								ElseIf columns(0) = "0000" Or columns(1) = "0000" Then
+									sMsg = Msg91
+								ElseIf IndSectionUseCheck(columns(0), columns(1)) Then
+									sMsg = Msg92
+								End If
+								'CSVのコード重複チェック
+								For i = 1 To SectionCSVCnt - 1
+									If sMsg = "" And SectionCSV(i).ECode.ToUpper = .ECode.ToUpper Then
+										sMsg = Msg85
+									End If
+								Next i
+							End With
+						End If
+					ElseIf columns(0) = CodeLine Then
+						lRet = False
+					End If
+				End If
+			Loop
+			FileClose(FileNo)
+
+			' 登録済みコード、上位セクションコード（CSV内か登録済みであること）のチェック
+			If sMsg = "" And SectionCSVCnt > 0 Then
+				If Not DBOpen(cn1, "VelvoMex2", "181") Then
+					End
+				End If
+				For i = 1 To SectionCSVCnt
+					If sMsg = "" Then
+						With SectionCSV(i)
+							sQ = "SCode = '" & Replace(.ECode, "'", "''") & "'"
+							If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "SectionInfo", sQ, recCount, "182") Then
+								End
+							End If
+							If recCount > 0 Then
+								sMsg = Msg87
+							ElseIf Not .SCode = "" Then
+								recCount = 0
+								For j = 1 To SectionCSVCnt
+									If SectionCSV(j).ECode.ToUpper = .SCode.ToUpper And Not i = j Then
+										recCount = 1
+									End If
+								Next j
+								sQ = "SCode = '" & Replace(.SCode, "'", "''") & "'"
+								If recCount = 0 AndAlso Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "SectionInfo", sQ, recCount, "183") Then
+									End
+								End If
+								If recCount = 0 Then
+									sMsg = Msg86
+								End If
+							End If
+							Line = .LNo
+							sdata = .Ldata
+						End With
+					End If
+				Next i
+				If Not DBClose(cn1, "184") Then
+					End
+				End If
+			End If
+
+			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+			System.Windows.Forms.Application.DoEvents()
+			If sMsg <> "" Then
+				MsgBox(sMsg & vbCrLf & "Line=" & Format(Line, "") & " Line Data=" & sdata, , Title1)
+				Exit Sub
+			End If
+		Catch ex As Exception
+			FileClose(FileNo)
+			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+			System.Windows.Forms.Application.DoEvents()
+			If Line <> 0 Then
+				MsgBox(Msg83 & vbCrLf & "Line=" & Format(Line, "") & " Line Data=" & sdata, , Title1)
+			Else
+				MsgBox(Msg83, , Title1)
+			End If
+			Exit Sub
+		End Try
+
+		If SectionCSVCnt > 0 Then
+			' TBLへの追加
+			If Not DBOpen(cn1, "VelvoMex2", "185") Then
+				End
+			End If
+			For i = 1 To SectionCSVCnt
+				sValues = ""
+				arcValues = ""
+				sFields = ""
+				arcFields = ""
+				SectionInfoCSVValues(SectionCSV(i), sValues, arcValues)
+				SectionInfoCSVFields(sFields, arcFields)
+				If Not RecordInsert(cn1, cmd1, dr1, "VelvoMex2", "SectionInfo", sFields, sValues, "186") Then
+					End
+				End If
+				If Not RecordInsert(cn1, cmd1, dr1, "VelvoMex2", "ArcInfo", arcFields, arcValues, "187") Then
+					End
+				End If
+			Next i
+			If Not DBClose(cn1, "188") Then
+				End
+			End If
+
+			' Log 書込み
+			LogWkClear(LogFile)
+			LogFile.LogDate = Now
+			LogFile.LogCode = "1020"
+			LogFile.UID = AdminInfo.UID
+			LogFile.Name = AdminInfo.Name
+			LogFile.LogData1 = FPath
+			LogWrite(LogFile)
+
+			MsgBox(Msg39, , Title1)
+		End If
+
+	End Sub
+
+	'   共通マスタ - セクション登録、編集、表示
+	Private Sub ButtonSectionMamualEntry_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonSectionMamualEntry.Click
+		FormSectionManualEntry.ShowDialog()
+		FormSectionManualEntry.Close()
+	End Sub
+
+	Private Sub ButtonSectionEdit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonSectionEdit.Click
+		FormSectionEdit.ShowDialog()
+		FormSectionEdit.Close()
+	End Sub
+
+	Private Sub ButtonSectionDisp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonSectionDisp.Click
+		PrintDisable = False
+		FormSectionDisp.ShowDialog()
+		FormSectionDisp.Close()
+	End Sub
+
+	'   共通マスタ - 独立セクション登録、編集、表示
+	Private Sub ButtonIndSectionEntry_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonIndSectionEntry.Click
+		FormIndSEctionEntry.ShowDialog()
+		FormIndSEctionEntry.Close()
+	End Sub
+
+	Private Sub ButtonIndSectionEdit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonIndSectionEdit.Click
+		FormIndSectionEdit.ShowDialog()
+		FormIndSectionEdit.Close()
+	End Sub
+
+	Private Sub ButtonIndSectionDisp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonIndSectionDisp.Click
+		PrintDisable = False
+		FormIndSectionDisp.ShowDialog()
+		FormIndSectionDisp.Close()
+	End Sub
+
 	'   共通マスタ - セクション情報マスタ突合チェック処理(ボタン)
 	Private Sub ButtonMatchingCheck_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonMatchingCheck.Click
 		Dim i As Integer
@@ -591,8 +830,8 @@ Partial Public Class FormMenu
 				If Not dr1.IsDBNull(1) Then
 					sSCode = dr1.GetString(1)
 					strCode = "ECode = '" & Replace(sSCode, "'", "''") & "'"
-					If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "ArcInfo", strCode, SecValue, "270") Then End
-					If SecValue = 1 Then
+					If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "ArcInfo", strCode, cnt, "270") Then End
+					If cnt = 1 Then
 					Else
 						sFields = "SCode, ECode"
 						strVALs = "NULL, '" & Replace(sSCode, "'", "''") & "'"
