@@ -152,7 +152,7 @@ Public Class FormDeleteRecover
 
             ' Both zero and duplicate matches are rejected; only exactly one user row lets the
             ' filter go ahead.
-            If RecordCountGet(cn1, cmd1, dr1, "InfoCiecle2", "UserInfo", Userwhere, MaxCount, "365") = False Then End
+            If RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "UserInfo", Userwhere, MaxCount, "365") = False Then End
             '該当データが、0件のとき
             If MaxCount <> 1 Then
                 '仮削除データテーブルクローズ

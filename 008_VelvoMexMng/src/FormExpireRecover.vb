@@ -124,7 +124,7 @@ Public Class FormExpireRecover
             ' Single quotes are doubled so the ID stays inside the SQL literal. For example,
             ' O'Neil becomes 'O''Neil'.
             Where = "UID = '" & Replace(txtID.Text, "'", "''") & "'"
-            If RecordCountGet(cn1, cmd1, dr1, "InfoCiecle2", "UserInfo", Where, UserCount, "414") = False Then
+            If RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "UserInfo", Where, UserCount, "414") = False Then
                 End
             End If
             Select Case UserCount
@@ -250,9 +250,7 @@ Public Class FormExpireRecover
                     Next
                     If p > 0 Then
                         DataArea.DataInfoWk1(p).ERead = DTPNew.Value.Date
-                        ' WarnningDate takes the ERead of entry i, while ERead was just changed on
-                        ' entry p, so the two coincide only when p equals i.
-                        DataArea.DataInfoWk1(p).WarnningDate = DataArea.DataInfoWk1(i).ERead
+                        DataArea.DataInfoWk1(p).WarnningDate = DataArea.DataInfoWk1(p).ERead
                         ' DelMark makes GridEdit(2) drop this entry from the grid and from
                         ' DataInfoWk1 without reading the database again.
                         DataArea.DelMark(p) = True                          'Delete mark on

@@ -363,6 +363,160 @@ Partial Public Class FormMenu
 
     End Sub
 
+    '*******************************
+    '* 仮削除データ表示、印刷・復旧
+    '*******************************
+    Private Sub ButtonDeleteDisp_Click(sender As Object, e As EventArgs) Handles ButtonDeleteDisp.Click
+
+        DataArea.DeleteRecover = False
+        FormDeleteRecover.ShowDialog()
+        FormDeleteRecover.Close()
+
+    End Sub
+
+    Private Sub ButtonDeleteRecover_Click(sender As Object, e As EventArgs) Handles ButtonDeleteRecover.Click
+
+        DataAccess.ControlInfoReadAgain(DataArea.ControlInfo)
+
+        If DataArea.ControlInfo.ModeStatue = True Then
+            MsgBox(DataArea.Msg32, MsgBoxStyle.OkOnly, DataArea.Title1)
+            Exit Sub
+        End If
+
+        DataArea.DeleteRecover = True
+        FormDeleteRecover.ShowDialog()
+        FormDeleteRecover.Close()
+
+    End Sub
+
+    '*******************************
+    '* 期限切れデータ表示、印刷・復旧
+    '*******************************
+    Private Sub ButtonExpireDisp_Click(sender As Object, e As EventArgs) Handles ButtonExpireDisp.Click
+
+        DataArea.ExpireRecover = False
+        FormExpireRecover.ShowDialog()
+        FormExpireRecover.Close()
+
+    End Sub
+
+    Private Sub ButtonExpireRecover_Click(sender As Object, e As EventArgs) Handles ButtonExpireRecover.Click
+
+        DataAccess.ControlInfoReadAgain(DataArea.ControlInfo)
+
+        If DataArea.ControlInfo.ModeStatue = True Then
+            MsgBox(DataArea.Msg32, MsgBoxStyle.OkOnly, DataArea.Title1)
+            Exit Sub
+        End If
+
+        DataArea.ExpireRecover = True
+        FormExpireRecover.ShowDialog()
+        FormExpireRecover.Close()
+
+    End Sub
+
+    '*******************************
+    '* 仮削除データ完全削除
+    '*******************************
+    Private Sub ButtonTotalyDelete_Click(sender As Object, e As EventArgs) Handles ButtonTotalyDelete.Click
+        Dim Flag As Boolean
+
+        DataAccess.ControlInfoReadAgain(DataArea.ControlInfo)
+
+        If DataArea.ControlInfo.ModeStatue = True Then
+            MsgBox(DataArea.Msg32, MsgBoxStyle.OkOnly, DataArea.Title1)
+            Exit Sub
+        End If
+
+        If MsgBox(DataArea.Msg34, MsgBoxStyle.YesNo, DataArea.Title1) = MsgBoxResult.No Then
+            Exit Sub
+        End If
+
+        Cursor.Current = Cursors.WaitCursor
+        Application.DoEvents()
+
+        VelvoMexMng.DelMarkDataDelete2(Flag, "1260", False, Now)
+
+        Cursor.Current = Cursors.Default
+        Application.DoEvents()
+
+        MsgBox(DataArea.Msg39, MsgBoxStyle.OkOnly, DataArea.Title1)
+
+    End Sub
+
+    '*******************************
+    '* 期限切れデータ削除
+    '*******************************
+    Private Sub ButtonExpireDelete_Click(sender As Object, e As EventArgs) Handles ButtonExpireDelete.Click
+        Dim Where As String = ""
+
+        DataAccess.ControlInfoReadAgain(DataArea.ControlInfo)
+
+        If DataArea.ControlInfo.ModeStatue = True Then
+            MsgBox(DataArea.Msg32, MsgBoxStyle.OkOnly, DataArea.Title1)
+            Exit Sub
+        End If
+
+        If MsgBox(DataArea.Msg34, MsgBoxStyle.YesNo, DataArea.Title1) = MsgBoxResult.No Then
+            Exit Sub
+        End If
+
+        Cursor.Current = Cursors.WaitCursor
+        Application.DoEvents()
+
+        '期限切れデータ（FormExpireRecover の一覧と同じ条件）
+        SQLCreate.ExpireWhere(False, "", False, Now, Now, Where)
+        VelvoMexMng.DataDelete(Where, "1280")
+
+        Cursor.Current = Cursors.Default
+        Application.DoEvents()
+
+        MsgBox(DataArea.Msg39, MsgBoxStyle.OkOnly, DataArea.Title1)
+
+    End Sub
+
+    '*******************************
+    '* DBクリーンアップ
+    '*******************************
+    Private Sub ButtonDBCleanUp_Click(sender As Object, e As EventArgs) Handles ButtonDBCleanUp.Click
+
+        DataAccess.ControlInfoReadAgain(DataArea.ControlInfo)
+
+        If DataArea.ControlInfo.ModeStatue = True Then
+            MsgBox(DataArea.Msg32, MsgBoxStyle.OkOnly, DataArea.Title1)
+            Exit Sub
+        End If
+
+        If MsgBox(DataArea.Msg40, MsgBoxStyle.YesNo, DataArea.Title1) = MsgBoxResult.No Then
+            Exit Sub
+        End If
+
+        Cursor.Current = Cursors.WaitCursor
+        Application.DoEvents()
+
+        ' 006 のタイマーオペレーションと同じく、VelvoMex2・3・4 を開いたままクリーンアップする
+        If DBOpen(cn22, "VelvoMex2", "960") = False Then End
+        If DBOpen(cn3, "VelvoMex3", "961") = False Then End
+        If DBOpen(cn4, "VelvoMex4", "962") = False Then End
+        CleanUp1.CleanUpA(DataArea.AdminInfo.UID, DataArea.AdminInfo.Name)
+        If DBClose(cn4, "963") = False Then End
+        If DBClose(cn3, "964") = False Then End
+        If DBClose(cn22, "965") = False Then End
+
+        Cursor.Current = Cursors.Default
+        Application.DoEvents()
+
+        Call LogWkClear(LogFile)
+        LogFile.LogDate = Now
+        LogFile.LogCode = "1300"
+        LogFile.UID = DataArea.AdminInfo.UID
+        LogFile.Name = DataArea.AdminInfo.Name
+        Call LogWrite(LogFile)
+
+        MsgBox(DataArea.Msg39, MsgBoxStyle.OkOnly, DataArea.Title1)
+
+    End Sub
+
     Private Sub ButtonStat_Click(sender As Object, e As EventArgs) Handles ButtonStat.Click
         FormStatDisp.ShowDialog()
         FormStatDisp.Close()

@@ -311,17 +311,26 @@ Module VelvoMexMng
     '*******************************************************************************
     Sub DelMarkDataDelete2(ByRef Flag As Boolean, ByVal ID As String, ByVal Abs As Boolean, ByVal SRead As Date)
         Dim WhereStr As String
+
+        WhereStr = "DelMark = TRUE"
+        If Abs Then
+            WhereStr = WhereStr & " AND InfiniteRead = TRUE AND SRead < #" & Format(SRead) & "#"
+        End If
+        DataDelete(WhereStr, ID)
+        Flag = True
+    End Sub
+
+    '*******************************************************************************
+    '*  WhereStr に合う伝達情報の完全削除（添付ファイル・宛先・返信と返信添付ファイルも削除する）
+    '*  ID      : (I) ログコード
+    '*******************************************************************************
+    Sub DataDelete(ByVal WhereStr As String, ByVal ID As String)
         Dim WhereStr1 As String
         Dim DataCount As Integer
         Dim Count As Integer
         Dim DataInx As Integer
         Dim Inx As Integer
         Dim RecInx As Integer
-
-        WhereStr = "DelMark = TRUE"
-        If Abs Then
-            WhereStr = WhereStr & " AND InfiniteRead = TRUE AND SRead < #" & Format(SRead) & "#"
-        End If
 
         If DBOpen(cn3, "VelvoMex3", "940") = False Then End
         If DBOpen(cn4, "VelvoMex4", "941") = False Then End
@@ -373,20 +382,35 @@ Module VelvoMexMng
         Next
         If DBClose(cn4, "952") = False Then End
         If DBClose(cn3, "953") = False Then End
-        Flag = True
     End Sub
 
     '*******************************************************************************
     '*  プロセス起動確認
     '*******************************************************************************
     Function ProcessAliveCheck(ByRef myName As String, ByVal ExeLength As Integer, ByRef ProcessID As Integer) As Boolean
+        Dim Name As String
+
         ProcessAliveCheck = False
         For Each pc As Process In System.Diagnostics.Process.GetProcesses
-            If pc.ProcessName = Mid(myName, 1, ExeLength - 4) Then
-                ProcessID = pc.Id
-                ProcessAliveCheck = True
-                Exit For
-            End If
+            Try
+                Name = pc.ProcessName
+                ' Mono の下では他の .NET プロセスの名前が実行環境（mono-sgen）になるので、コマンド行の .exe 名で見る
+                If Name.Contains("mono") AndAlso File.Exists("/proc/" & pc.Id & "/cmdline") Then
+                    For Each Arg As String In File.ReadAllText("/proc/" & pc.Id & "/cmdline").Split(ChrW(0))
+                        If Arg.EndsWith(".exe") Then
+                            Name = Path.GetFileNameWithoutExtension(Arg.Replace("\"c, "/"c))
+                            Exit For
+                        End If
+                    Next
+                End If
+                If Name = Mid(myName, 1, ExeLength - 4) Then
+                    ProcessID = pc.Id
+                    ProcessAliveCheck = True
+                    Exit For
+                End If
+            Catch ex As Exception
+                ' 一覧の取得後に終了したプロセス（名前が取れない）
+            End Try
         Next
     End Function
 
