@@ -250,9 +250,9 @@ Public Class FormUserDisp
                     End With
                 Next
             End If
-            If Not DBClose(cn1, "337") Then
-                End
-            End If
+        End If
+        If Not DBClose(cn1, "337") Then
+            End
         End If
         ' Until a row is clicked, the select button does nothing.
         Slct = False
@@ -358,7 +358,7 @@ Public Class FormUserDisp
             If .CurrentCell IsNot Nothing AndAlso (.CurrentCell.RowIndex >= 0 And .CurrentCell.RowIndex < .RowCount) Then
                 '
                 'カーソル行参照
-                For i = 1 To Rcnt
+                For i = 1 To DtCnt
                     ' Grid row r was filled from UserDispTemp(r + 1), so matching on UID finds
                     ' that same entry.
                     If .Item(0, .CurrentCell.RowIndex).Value = UserDispTemp(i).UID Then

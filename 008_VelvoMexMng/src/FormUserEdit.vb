@@ -57,6 +57,7 @@ Public Class FormUserEdit
 
         With DataArea.UserCSV(DataArea.UserCSVCnt)
 
+            .EntryDate = DataArea.UserEditWk.EntryDate
             .UID = txtUID.Text
             .PWD = txtPWD.Text
             ' A blank password box means "keep the stored password". The stored value then goes

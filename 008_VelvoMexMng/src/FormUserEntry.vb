@@ -194,7 +194,7 @@ Public Class FormUserEntry
             MsgBox(DataArea.Msg109, MsgBoxStyle.OkOnly, DataArea.Title1)
             Exit Sub
         End If
-        If UserCount > 1 Then
+        If UserCount > 0 Then
             RecIdx = 0
             For j = 1 To UserCount
                 If RecordGet(cn1, cmd1, dr1, "VelvoMex2", "UserInfo", "", RecIdx, "306") = False Then
