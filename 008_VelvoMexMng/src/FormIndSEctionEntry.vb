@@ -12,10 +12,10 @@ Public Class FormIndSEctionEntry
             .RestoreDirectory = True
             If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 strThisFlder = New System.IO.DirectoryInfo(.FileName).Name
-                ' Parent folder is the text before the first "\name" match, compared
+                ' Parent folder is the text before the first separator + name match, compared
                 ' case-insensitively. Example: C:\data\a.csv gives name a.csv, match at 8, parent
                 ' C:\data.
-                strParentFld = Mid(.FileName, 1, InStr(1, .FileName, "\" & strThisFlder, CompareMethod.Text) - 1)
+                strParentFld = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar & strThisFlder, CompareMethod.Text) - 1)
                 ' Only files directly inside CSVPath are accepted, so just the file name is
                 ' stored.
                 If .InitialDirectory <> strParentFld Then
@@ -37,7 +37,7 @@ Public Class FormIndSEctionEntry
             .RestoreDirectory = True
             If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 strThisFlder = New System.IO.DirectoryInfo(.FileName).Name
-                strParentFld = Mid(.FileName, 1, InStr(1, .FileName, "\" & strThisFlder, CompareMethod.Text) - 1)
+                strParentFld = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar & strThisFlder, CompareMethod.Text) - 1)
                 If .InitialDirectory <> strParentFld Then
                     MsgBox(DataArea.Msg14, , DataArea.Title1)
                     Exit Sub

@@ -125,7 +125,7 @@ Public Class FormIndSectionEdit
             ' Splits the selection into folder and file name. For example, "C:\csv\a.csv" gives
             ' Wk1 "a.csv" and FName "C:\csv". The check below accepts only files directly in
             ' CSVPath, and only the bare file name is stored.
-            FName = Mid(OFDCSV.FileName, 1, InStr(1, OFDCSV.FileName, "\" & Wk1, CompareMethod.Text) - 1)
+            FName = Mid(OFDCSV.FileName, 1, InStr(1, OFDCSV.FileName, IO.Path.DirectorySeparatorChar & Wk1, CompareMethod.Text) - 1)
             'パスが正当なものか確認
             If OFDCSV.InitialDirectory <> FName Then
                 MsgBox(Msg14, , Title1)
@@ -165,7 +165,7 @@ Public Class FormIndSectionEdit
             'ファイル名、パスの格納
             Wk1 = New System.IO.DirectoryInfo(OFDCSV.FileName).Name
             ' Same split and folder check as the normal-section browse.
-            FName = Mid(OFDCSV.FileName, 1, InStr(1, OFDCSV.FileName, "\" & Wk1, CompareMethod.Text) - 1)
+            FName = Mid(OFDCSV.FileName, 1, InStr(1, OFDCSV.FileName, IO.Path.DirectorySeparatorChar & Wk1, CompareMethod.Text) - 1)
             'パスが正当なものか確認
             If OFDCSV.InitialDirectory <> FName Then
                 MsgBox(Msg14, , Title1)

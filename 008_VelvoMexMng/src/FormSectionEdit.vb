@@ -137,9 +137,9 @@ Public Class FormSectionEdit
                 'フォルダーも含め選択されたファイル名を表示
                 FName = New DirectoryInfo(.FileName).Name
                 'フォルダー部分
-                FPath = Mid(.FileName, 1, InStr(1, .FileName, "\" + FName, CompareMethod.Text) - 1)
+                FPath = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar + FName, CompareMethod.Text) - 1)
                 ' Only the file name is stored, so the file must sit directly in CSVPath. FPath
-                ' has no trailing backslash, so CSVPath must match in that form. Example:
+                ' has no trailing separator, so CSVPath must match in that form. Example:
                 ' "C:\csv\a.csv" gives FName "a.csv" and FPath "C:\csv".
                 If .InitialDirectory <> FPath Then
                     MsgBox(Msg14, , Title1)
@@ -173,7 +173,7 @@ Public Class FormSectionEdit
                 'フォルダーも含め選択されたファイル名を表示
                 FName = New DirectoryInfo(.FileName).Name
                 'フォルダー部分
-                FPath = Mid(.FileName, 1, InStr(1, .FileName, "\" + FName, CompareMethod.Text) - 1)
+                FPath = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar + FName, CompareMethod.Text) - 1)
                 ' Same rule as the normal-section file: the file must sit directly in CSVPath.
                 If .InitialDirectory <> FPath Then
                     MsgBox(Msg14, , Title1)

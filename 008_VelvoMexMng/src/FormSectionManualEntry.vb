@@ -19,10 +19,10 @@ Public Class FormSectionManualEntry
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 'CSVファイルを格納するフォルダパスの確認
                 FName = New IO.DirectoryInfo(.FileName).Name
-                ' FName is the last path segment. FPath is everything before its first "\" + FName
+                ' FName is the last path segment. FPath is everything before its first separator + FName
                 ' match (case-insensitive), e.g. "C:\Data\CSV\a.csv" gives "C:\Data\CSV". The file
                 ' must sit directly in CSVPath, because only the file name is kept.
-                FPath = Mid(.FileName, 1, InStr(1, .FileName, "\" & FName, CompareMethod.Text) - 1)
+                FPath = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar & FName, CompareMethod.Text) - 1)
                 If .InitialDirectory <> FPath Then
                     MsgBox(DataArea.Msg14, , DataArea.Title1)
                     Exit Sub
@@ -47,7 +47,7 @@ Public Class FormSectionManualEntry
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 'CSVファイルを格納するフォルダパスの確認
                 FName = New IO.DirectoryInfo(.FileName).Name
-                FPath = Mid(.FileName, 1, InStr(1, .FileName, "\" & FName, CompareMethod.Text) - 1)
+                FPath = Mid(.FileName, 1, InStr(1, .FileName, IO.Path.DirectorySeparatorChar & FName, CompareMethod.Text) - 1)
                 If .InitialDirectory <> FPath Then
                     MsgBox(DataArea.Msg14, , DataArea.Title1)
                     Exit Sub

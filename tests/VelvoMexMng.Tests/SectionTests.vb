@@ -77,12 +77,17 @@ Public Class SectionTests
         Assert.True(DBOpen(cn2, "VelvoMex2", "t5") And RecordInsert(cn2, cmd2, dr2, "VelvoMex2", "UserInfo", f, v, "t6") And DBClose(cn2, "t7"))
     End Sub
 
+    ' The print dialog's OK, then the pages rendered by a preview controller in place of the printer's (Mono's dialog
+    ' sets the document's controller on OK).
     Private Shared Pages As Integer
-    Private Shared Sub Preview(doc As PrintDocument)
+    Private Shared Function PrintOK(doc As PrintDocument) As Action(Of Form)
         Pages = 0
-        doc.PrintController = New PreviewPrintController()
         AddHandler doc.EndPrint, Sub(s, e) Pages = CType(doc.PrintController, PreviewPrintController).GetPreviewPageInfo().Length
-    End Sub
+        Return Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
+                                                          f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                                          doc.PrintController = New PreviewPrintController()
+                                                      End Sub))
+    End Function
 
     Private Shared Function Tree(nodes As TreeNodeCollection) As String
         Return String.Join(" ", nodes.Cast(Of TreeNode).Select(Function(n) n.Text & If(n.Nodes.Count > 0, "(" & Tree(n.Nodes) & ")", "")))
@@ -150,9 +155,14 @@ Public Class SectionTests
     <Fact>
     Sub SectionsAreEnteredByHand()
         Using m As New Menu()
+            Dim rights = Csv("rights.csv")
             Using a As New MsgBoxAnswer(Work(Of FormSectionManualEntry)(Sub(f)
                                                                             f.txtSCode.Text = "S1"
                                                                             f.txtName.Text = "Sales"
+                                                                            Post(f.ButtonNCSV)
+                                                                        End Sub), Pick(rights),
+                                        Work(Of FormSectionManualEntry)(Sub(f)
+                                                                            f.txtNCSVCol.Text = "C1"
                                                                             Post(f.ButtonEntry)
                                                                         End Sub), "OK",
                                         Work(Of FormSectionManualEntry)(Sub(f)
@@ -171,6 +181,7 @@ Public Class SectionTests
                 Assert.Equal({Msg26, Msg26, Msg88}, a.Shown.Where(Function(s) s.StartsWith("Msg")))
             End Using
             Assert.Equal(2, Rows("VelvoMex2", "SectionInfo"))
+            Assert.Equal(1, Rows("VelvoMex2", "SectionInfo", "SCode = 'S1' AND NRightFName = 'rights.csv' AND NRightColCode = 'C1'"))
             Assert.Equal(1, Rows("VelvoMex2", "ArcInfo", "SCode = 'S1' AND ECode = 'S2'"))
             Assert.Equal(2, Logs("1030"))
         End Using
@@ -224,12 +235,12 @@ Public Class SectionTests
             Section("S2", "Team", "S1")
             Section("S3", "Unit", "S2")
             Section("T1", "Other")
-            Dim shown = "", printed = 0
+            Dim shown = "", doc As PrintDocument = Nothing
             Using a As New MsgBoxAnswer(Work(Of FormSectionDisp)(Sub(d)
                                                                      shown = Tree(d.TVSection.Nodes)
-                                                                     Preview(d.PrintDocument1)
+                                                                     doc = d.PrintDocument1
                                                                      Post(d.ButtonPrint)
-                                                                 End Sub), "OK", "戻る")
+                                                                 End Sub), New Action(Of Form)(Sub(f) PrintOK(doc)(f)), "戻る")
                 Sec(m).ButtonSectionDisp.PerformClick()
             End Using
             Assert.Equal("S1 : Sales(S2 : Team(S3 : Unit)) T1 : Other", shown)
@@ -237,9 +248,9 @@ Public Class SectionTests
             Assert.Contains("        Section Code = S3, Section Name = Unit, Upper Section Code = S2", PrintData)
             Using a As New MsgBoxAnswer(Work(Of FormIndSectionDisp)(Sub(d)
                                                                         shown = String.Join(" ", d.DGVSection.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & ":" & r.Cells(1).Value))
-                                                                        Preview(d.PrintDocument1)
+                                                                        doc = d.PrintDocument1
                                                                         Post(d.ButtonPrint)
-                                                                    End Sub), "OK", "戻る")
+                                                                    End Sub), New Action(Of Form)(Sub(f) PrintOK(doc)(f)), "戻る")
                 Sec(m).ButtonIndSectionDisp.PerformClick()
             End Using
             Assert.Equal("0000:Orphan X000:Other1", shown)
