@@ -473,6 +473,7 @@ Public Class DataTests
             ' Not the exit code: after End, Mono may still report a form finalized during shut-down.
             Assert.False(err.Contains("job failed"), err)
         End Using
+        Directory.Delete(dir, True)
     End Sub
 
 End Class
