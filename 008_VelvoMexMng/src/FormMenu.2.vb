@@ -210,7 +210,7 @@ Partial Public Class FormMenu
 
             FileNo = FreeFile()
 
-            FileOpen(FileNo, FileName, OpenMode.Append)
+            FileOpen(FileNo, FilePath, OpenMode.Append)
 
             ' Each line is rebuilt here without vbNewLine because PrintLine ends every line
             ' itself. The text built by LogEdit is overwritten.

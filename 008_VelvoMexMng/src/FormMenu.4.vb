@@ -528,8 +528,12 @@ Partial Public Class FormMenu
         Try
 
             ' The manual is expected next to the executable and is opened with the program
-            ' associated with PDF files.
-            Process.Start(My.Application.Info.DirectoryPath + "\VelvoMex取扱説明書.pdf")
+            ' associated with PDF files (under Mono on Linux through xdg-open, as Mono opens no document itself).
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & My.Application.Info.DirectoryPath & "/VelvoMex取扱説明書.pdf""")
+            Else
+                Process.Start(My.Application.Info.DirectoryPath + "\VelvoMex取扱説明書.pdf")
+            End If
 
         Catch
 

@@ -131,7 +131,7 @@ Partial Public Class FormMenu
             LogWrite(LogFile)
             WRbTermAppoint = RbTermAppoint.Checked
             WDDTPFrom = DDTPFrom.Value
-            WDDTPFrom = DDTPTo.Value
+            WDDTPTo = DDTPTo.Value
             WRbUID = RbUID.Checked
             WTextBoxUID = TextBoxUID.Text
             WRbSys = RbSys.Checked

@@ -239,8 +239,8 @@ Module LogFunc
                 "# AND LogDate < #" & _
                 Format(DateAdd(DateInterval.Day, 1, Tt.Date)) & "#"
         End If
-        ' Kind 0 matches any UID, 1 matches LID, and any other value matches the fixed UID
-        ' '000000'.
+        ' Kind 0 matches any UID, 1 matches LID, and any other value matches the UID the timer
+        ' jobs log under, '00000000'.
         If Kind <> 0 Then
             If Wh <> "" Then
                 Wh &= " AND "
@@ -248,7 +248,7 @@ Module LogFunc
             If Kind = 1 Then
                 Wh &= "UID = '" & Replace(LID, "'", "''") & "'"
             Else
-                Wh &= "UID = '000000'"
+                Wh &= "UID = '00000000'"
             End If
         End If
         If DBOpen(cn2, "VelvoMex5", "282") = False Then
@@ -317,7 +317,7 @@ Module LogFunc
             If Kind = 1 Then
                 Wh &= "UID = '" & Replace(LID, "'", "''") & "'"
             Else
-                Wh &= "UID = '000000'"
+                Wh &= "UID = '00000000'"
             End If
         End If
         If DBOpen(cn2, "VelvoMex5", "278") = False Then
