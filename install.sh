@@ -4,4 +4,4 @@ set -e
 SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
 $SUDO apt-get update
 DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y mono-complete xvfb xauth mono-fastcgi-server4 nginx-light \
-  python3-aiosmtpd cups printer-driver-cups-pdf
+  python3-aiosmtpd cups printer-driver-cups-pdf xdg-utils
