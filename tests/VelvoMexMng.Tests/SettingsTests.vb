@@ -180,6 +180,18 @@ Public Class SettingsTests
             Assert.Equal(1, Logs("1570", $" AND LogData1 = '{period}' AND LogData2 = 'UID = u01'"))
             Assert.Equal(1, Logs("1580", $" AND LogData1 = '{period}' AND LogData2 = 'UID = u01'"))
 
+            ' Display of the timer jobs' rows alone (system), over all time.
+            work = Sub(d)
+                       shown = CType(d, FormPreview).TextLog.Text
+                       MsgBoxAnswer.Click(d, "戻る")
+                   End Sub
+            Using a As New MsgBoxAnswer(work)
+                LogTab(m, False, sys:=True).ButtonLogDisp.PerformClick()
+            End Using
+            Assert.Contains("timer", shown)
+            Assert.DoesNotContain("mine", shown)
+            Assert.Equal(1, Logs("1570", " AND LogData1 = 'ALL Term' AND LogData2 = 'System'"))
+
             ' File out of u01 over all time, to the file chosen in the save dialog.
             Dim file = Path.GetFullPath(Path.Combine(DBPath, "..", "out.log"))
             Dim pick As Action(Of Form) = Sub(d)
