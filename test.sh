@@ -1,5 +1,5 @@
 #!/bin/sh
-# Builds every part and runs all tests (form tests need a display: xvfb-run).
+# Builds every part and runs all tests (the form tests run on an Xvfb display).
 set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
@@ -11,4 +11,10 @@ if ! lpstat -p PDF >/dev/null 2>&1; then
     lpadmin -d PDF
 fi
 dotnet build VelvoMex.sln
-xvfb-run -a dotnet test VelvoMex.sln --no-build
+# One display for all tests; Xvfb writes its number once it accepts clients.
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>/tmp/velvomex-xvfb.$$ &
+XVFB=$!
+trap 'kill $XVFB; rm -f /tmp/velvomex-xvfb.$$' EXIT
+while [ ! -s /tmp/velvomex-xvfb.$$ ]; do sleep 0.2; done
+export DISPLAY=:$(cat /tmp/velvomex-xvfb.$$)
+dotnet test VelvoMex.sln --no-build
