@@ -3,64 +3,12 @@
 ''' ChoiceIndicate True: the source of the transfer (FSectionWk, FromChoice); False: the target (TSectionWk, ToChoice).
 ''' </summary>
 Public Class FormMoveIndSectionChoice
+    Inherits FormMoveSectionChoice
 
-    Private Rcnt As Integer
-    Private SlctNo As Integer
-    Private SectionList() As SectionInfo_STR
-
-    Private Sub FormMoveIndSectionChoice_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim Rc As Integer
-
-        If ChoiceIndicate Then
-            Me.Text = "異動元独立セクション選択"
-        Else
-            Me.Text = "異動先独立セクション選択"
-        End If
-        SlctNo = 0
-        If Not DBOpen(cn1, "VelvoMex2", "386") Then
-            End
-        End If
-        If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "IndSectionInfo", "", Rcnt, "387") Then
-            End
-        End If
-        ReDim SectionList(Rcnt)
-        Rc = 0
-        For i As Integer = 1 To Rcnt
-            If Not RecordGet(cn1, cmd1, dr1, "VelvoMex2", "IndSectionInfo", "", Rc, "388") Then
-                End
-            End If
-            IndSectionInfoRead(dr1, SectionList(i))
-            DGVSection.Rows.Add(SectionList(i).SCode, SectionList(i).Name)
-        Next
-        If Not DBClose(cn1, "389") Then
-            End
-        End If
-    End Sub
-
-    Private Sub DGVSection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DGVSection.Click
-        With DGVSection
-            If .CurrentCell IsNot Nothing AndAlso (.CurrentCell.RowIndex >= 0 And .CurrentCell.RowIndex < Rcnt) Then
-                ' Row r was filled from SectionList(r + 1).
-                SlctNo = .CurrentCell.RowIndex + 1
-                lblSelect.Text = "選択独立セクション : " & SectionList(SlctNo).SCode & "(" & SectionList(SlctNo).Name & ")"
-            End If
-        End With
-    End Sub
-
-    Private Sub ButtonSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelect.Click
-        If SlctNo = 0 Then Exit Sub
-        If ChoiceIndicate Then
-            FSectionWk = SectionList(SlctNo)
-            FromChoice = True
-        Else
-            TSectionWk = SectionList(SlctNo)
-            ToChoice = True
-        End If
-        Me.Close()
-    End Sub
-
-    Private Sub ButtonClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClose.Click
-        Me.Close()
+    Public Sub New()
+        Table = "IndSectionInfo"
+        KindName = "独立"
+        Code = 386
     End Sub
 
 End Class

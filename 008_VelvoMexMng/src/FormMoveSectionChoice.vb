@@ -7,32 +7,36 @@ Public Class FormMoveSectionChoice
     Private Rcnt As Integer
     Private SlctNo As Integer
     Private SectionList() As SectionInfo_STR
+    ' 独立セクション版（FormMoveIndSectionChoice）はテーブル・表示名・エラー番号だけが異なる
+    Protected Table As String = "SectionInfo"
+    Protected KindName As String = ""
+    Protected Code As Integer = 357
 
     Private Sub FormMoveSectionChoice_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Rc As Integer
 
         If ChoiceIndicate Then
-            Me.Text = "異動元セクション選択"
+            Me.Text = "異動元" & KindName & "セクション選択"
         Else
-            Me.Text = "異動先セクション選択"
+            Me.Text = "異動先" & KindName & "セクション選択"
         End If
         SlctNo = 0
-        If Not DBOpen(cn1, "VelvoMex2", "357") Then
+        If Not DBOpen(cn1, "VelvoMex2", Format(Code)) Then
             End
         End If
-        If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", "SectionInfo", "", Rcnt, "358") Then
+        If Not RecordCountGet(cn1, cmd1, dr1, "VelvoMex2", Table, "", Rcnt, Format(Code + 1)) Then
             End
         End If
         ReDim SectionList(Rcnt)
         Rc = 0
         For i As Integer = 1 To Rcnt
-            If Not RecordGet(cn1, cmd1, dr1, "VelvoMex2", "SectionInfo", "", Rc, "359") Then
+            If Not RecordGet(cn1, cmd1, dr1, "VelvoMex2", Table, "", Rc, Format(Code + 2)) Then
                 End
             End If
             SectionInfoRead(dr1, SectionList(i))
             DGVSection.Rows.Add(SectionList(i).SCode, SectionList(i).Name)
         Next
-        If Not DBClose(cn1, "360") Then
+        If Not DBClose(cn1, Format(Code + 3)) Then
             End
         End If
     End Sub
@@ -42,7 +46,7 @@ Public Class FormMoveSectionChoice
             If .CurrentCell IsNot Nothing AndAlso (.CurrentCell.RowIndex >= 0 And .CurrentCell.RowIndex < Rcnt) Then
                 ' Row r was filled from SectionList(r + 1).
                 SlctNo = .CurrentCell.RowIndex + 1
-                lblSelect.Text = "選択セクション : " & SectionList(SlctNo).SCode & "(" & SectionList(SlctNo).Name & ")"
+                lblSelect.Text = "選択" & KindName & "セクション : " & SectionList(SlctNo).SCode & "(" & SectionList(SlctNo).Name & ")"
             End If
         End With
     End Sub
