@@ -17,4 +17,4 @@ XVFB=$!
 trap 'kill $XVFB; rm -f /tmp/velvomex-xvfb.$$' EXIT
 while [ ! -s /tmp/velvomex-xvfb.$$ ]; do sleep 0.2; done
 export DISPLAY=:$(cat /tmp/velvomex-xvfb.$$)
-dotnet test VelvoMex.sln --no-build
+dotnet test VelvoMex.sln --no-build -m:1   # one test project at a time: parallel first connections to the display were refused now and then
