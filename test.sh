@@ -12,7 +12,7 @@ if ! lpstat -p PDF >/dev/null 2>&1; then
 fi
 dotnet build VelvoMex.sln
 # One display for all tests; Xvfb writes its number once it accepts clients.
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>/tmp/velvomex-xvfb.$$ &
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>/tmp/velvomex-xvfb.$$ &
 XVFB=$!
 trap 'kill $XVFB; rm -f /tmp/velvomex-xvfb.$$' EXIT
 while [ ! -s /tmp/velvomex-xvfb.$$ ]; do sleep 0.2; done
