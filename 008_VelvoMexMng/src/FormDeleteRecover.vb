@@ -45,6 +45,8 @@ Public Class FormDeleteRecover
 
         DataLoad = False
         DataCount = 0
+        ' Mono scales the controls after the first Resize; lay them out again on the scaled form.
+        FormDeleteRecover_Resize(Me, e)
     End Sub
 
     '********************************************************************************

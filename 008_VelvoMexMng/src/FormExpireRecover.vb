@@ -32,6 +32,8 @@ Public Class FormExpireRecover
         DataLoad = False
         DataCount = 0
 
+        ' Mono scales the controls after the first Resize; lay them out again on the scaled form.
+        FormExpireRecover_Resize(Me, e)
     End Sub
 
     Private Sub FormExpireRecover_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize

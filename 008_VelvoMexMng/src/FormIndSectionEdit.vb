@@ -211,6 +211,8 @@ Public Class FormIndSectionEdit
             Exit Sub
         End If
 
+        ' The values from before the change, for the log.
+        Dim Before As SectionInfo_STR = IndSectionEditWk
         '編集内容(画面の項目)を作業エリアにセット
         IndSectionEditWk.SCode = txtSCode.Text
         IndSectionEditWk.Name = txtName.Text
@@ -277,8 +279,8 @@ Public Class FormIndSectionEdit
             '管理者の名前
             LogFile.Name = AdminInfo.Name
             '操作内容
-            LogFile.LogData1 = SectionEditWk.SCode & " to " & txtSCode.Text
-            LogFile.LogData2 = SectionEditWk.Name & " to " & txtName.Text
+            LogFile.LogData1 = Before.SCode & " to " & txtSCode.Text
+            LogFile.LogData2 = Before.Name & " to " & txtName.Text
             'ログの書き込み(管理ログ)
             LogWrite(LogFile)
             '各フィールドのクリア
@@ -412,8 +414,8 @@ Public Class FormIndSectionEdit
                 '管理者の名前
                 LogFile.Name = AdminInfo.Name
                 '操作内容
-                LogFile.LogData1 = SectionEditWk.SCode & " to " & txtSCode.Text
-                LogFile.LogData2 = SectionEditWk.Name & " to " & txtName.Text
+                LogFile.LogData1 = IndSectionEditWk.SCode & " to " & txtSCode.Text
+                LogFile.LogData2 = IndSectionEditWk.Name & " to " & txtName.Text
                 ' Records the section the users were moved to.
                 LogFile.LogData3 = "0000"
 

@@ -256,6 +256,8 @@ Public Class FormUserDisp
         End If
         ' Until a row is clicked, the select button does nothing.
         Slct = False
+        ' Mono scales the controls after the first Resize; lay them out again on the scaled form.
+        FormUserDisp_Resize(Me, e)
     End Sub
     '
     ' ***********************************************************************************************

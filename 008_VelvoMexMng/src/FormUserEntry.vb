@@ -201,7 +201,7 @@ Public Class FormUserEntry
                     End
                 End If
                 Call UserInfoRead(dr1, UserInfo)
-                If UserInfo.UID = UserCSV(i).UID Then
+                If UserInfo.UID.ToUpper() = UserCSV(i).UID.ToUpper() Then
                     'DB切断
                     If DBClose(cn1, "307") = False Then
                         End

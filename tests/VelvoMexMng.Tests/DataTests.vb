@@ -119,14 +119,14 @@ Public Class DataTests
             Dim listed = ""
             Using a As New MsgBoxAnswer(Work(Of FormDeleteRecover)(Sub(f)
                                                                         f.ButtonDsp.PerformClick()
-                                                                        listed = f.DGVRecover(0, 0).Value & "," & f.DGVRecover(1, 0).Value & "," & f.DGVRecover.Rows.Count
+                                                                        listed = f.DGVRecover(0, 0).Value & "," & f.DGVRecover(1, 0).Value & "," & f.DGVRecover.Rows.Count & "," & Inside(f)
                                                                         Preview(f.PrintDocument1)
                                                                         MsgBoxAnswer.Click(f, "印刷")
                                                                     End Sub), "OK", "戻る")
                 Data(m.Form).ButtonDeleteDisp.PerformClick()
                 Assert.Equal(3, a.Shown.Count)
             End Using
-            Assert.Equal("gone,u01,2", listed)
+            Assert.Equal("gone,u01,2,True", listed)
             Assert.Equal(1, Pages)
             Assert.Equal(1, Logs("1620"))
         End Using
@@ -191,14 +191,14 @@ Public Class DataTests
             Dim listed = ""
             Using a As New MsgBoxAnswer(Work(Of FormExpireRecover)(Sub(f)
                                                                         f.ButtonDsp.PerformClick()
-                                                                        listed = f.DGVRecover(0, 0).Value & "," & f.DGVRecover.Rows.Count
+                                                                        listed = f.DGVRecover(0, 0).Value & "," & f.DGVRecover.Rows.Count & "," & Inside(f)
                                                                         Preview(f.PrintDocument1)
                                                                         MsgBoxAnswer.Click(f, "印刷")
                                                                     End Sub), "OK", "戻る")
                 Data(m.Form).ButtonExpireDisp.PerformClick()
                 Assert.Equal(3, a.Shown.Count)
             End Using
-            Assert.Equal("expired,2", listed)
+            Assert.Equal("expired,2,True", listed)
             Assert.Equal(1, Pages)
             Assert.Equal(1, Logs("1630"))
         End Using

@@ -5,6 +5,7 @@
 '                    FormMenu shown (m.Form); Dispose closes it and lets the lock go. Drive m.Form's buttons with
 '                    PerformClick inside a MsgBoxAnswer for the boxes and dialogs they open.
 '   SaveControl()    : writes the global ControlInfo back (e.g. ModeStatue = False, offline, for the guarded jobs).
+'   Inside(f)        : whether the form's controls all lie inside its window.
 '   Forms            : the program's default form instances (My.Forms of VelvoMexMng), as its code calls them.
 Imports System.IO
 Imports Xunit
@@ -46,6 +47,11 @@ Friend Module MngFixture
         ControlWrite(ControlInfo)
         Assert.True(DBClose(cn1, "t7"))
     End Sub
+
+    ' True when every control of the form lies inside its window (Mono scales a form's controls as it opens).
+    Function Inside(f As Form) As Boolean
+        Return f.Controls.Cast(Of Control)().All(Function(c) f.ClientRectangle.Contains(c.Bounds))
+    End Function
 
     Function Rows(db As String, table As String, Optional where As String = "") As Integer
         Assert.True(DBOpen(cn2, db, "t3"))

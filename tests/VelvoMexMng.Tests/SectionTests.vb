@@ -330,7 +330,10 @@ Public Class SectionTests
             Assert.Equal("I1,Board 2", picked)
             Assert.Equal(0, Rows("VelvoMex2", "IndSectionInfo", "SCode = 'I1'"))
             Assert.Equal(1, Rows("VelvoMex2", "UserInfo", "UID = 'u01' AND SCode = '0000'"))
-            Assert.Equal({1, 1, 1}, {Logs("1060"), Logs("1070"), Logs("1080")})
+            Assert.Equal(1, Logs("1060"))
+            ' The update and the delete log the section's own values from before the change.
+            Assert.Equal(1, Rows("VelvoMex5", "LogFile", "LogCode = '1070' AND LogData1 = 'I1 to I1' AND LogData2 = 'Board to Board 2'"))
+            Assert.Equal(1, Rows("VelvoMex5", "LogFile", "LogCode = '1080' AND LogData2 = 'Board 2 to Board 2'"))
         End Using
     End Sub
 

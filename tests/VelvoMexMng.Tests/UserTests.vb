@@ -155,14 +155,14 @@ Public Class UserTests
         End Using
     End Sub
 
-    ' Manual entry refuses a UID already stored (also when only one user is stored), an unknown section and a user
-    ' past MaxUserCount.
+    ' Manual entry refuses a UID already stored (also when only one user is stored, and in other case), an unknown
+    ' section and a user past MaxUserCount.
     <Fact>
     Sub ManualEntryRefusesStoredUIDMissingSectionAndTheCap()
         Using m As New Menu()
             User("e1", "0000")
             Assert.True(DBOpen(cn2, "VelvoMex2", "t7") And RecordDelete(cn2, cmd2, dr2, "VelvoMex2", "UserInfo", "UID = '000000'", "t8") And DBClose(cn2, "t9"))
-            Using a As New MsgBoxAnswer(Work(Of FormUserEntry)(Sub(f) Fill(f, "e1", "X000")), "OK",
+            Using a As New MsgBoxAnswer(Work(Of FormUserEntry)(Sub(f) Fill(f, "E1", "X000")), "OK",
                                         Work(Of FormUserEntry)(Sub(f) Fill(f, "e2", "NONE")), "OK",
                                         Work(Of FormUserEntry)(Sub(f)
                                                                    MaxUserCount = 1
@@ -215,7 +215,7 @@ Public Class UserTests
             Dim listed = ""
             Dim pages = 0
             Using a As New MsgBoxAnswer(Work(Of FormUserDisp)(Sub(f)
-                                                                  listed = f.DGVUser(0, 1).Value & "," & f.DGVUser(4, 1).Value & "," & f.ButtonSelect.Visible
+                                                                  listed = f.DGVUser(0, 1).Value & "," & f.DGVUser(4, 1).Value & "," & f.ButtonSelect.Visible & "," & Inside(f)
                                                                   Dim c As New PreviewPrintController()
                                                                   f.PrintDocument1.PrintController = c
                                                                   AddHandler f.PrintDocument1.EndPrint, Sub(s, e) pages = c.GetPreviewPageInfo().Length
@@ -224,7 +224,7 @@ Public Class UserTests
                 Tab(m).ButtonUserDisp.PerformClick()
                 Assert.Equal(3, a.Shown.Count)
             End Using
-            Assert.Equal("u01," & StoredSectionName("X000") & ",False", listed)
+            Assert.Equal("u01," & StoredSectionName("X000") & ",False,True", listed)
             Assert.Contains("UID = u01", PrintData)
             Assert.DoesNotContain("u02", PrintData)
             Assert.Equal(1, pages)
