@@ -125,7 +125,7 @@ Partial Public Class VelvoMexAddressee
         End With
         Try
             Col = -1
-            For Each Line As String In File.ReadAllLines(Session("CSVPath") & "\" & FName, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            For Each Line As String In File.ReadAllLines(Session("CSVPath") & "\" & FName, System.Text.Encoding.Default)
                 StrSep = Line.Split(","c)
                 If StrSep(0) = Session("CodeLine") Then
                     Col = Array.IndexOf(StrSep, ColCode)

@@ -423,8 +423,6 @@ Public Class VelvoMexReadDetail
                 .LogWk(3) = SaveFileName
                 .LogSelectInsert(.UserInfo.UID, .UserInfo.Name, 14, "4002", 3, .LogWk, "4102")
 
-                BaseDir = CStr(Session("DBPath") & "\SAttachSave\" & Dir)
-                SaveFileName = CStr(Session("DBPath") & "\SAttachSave\" & Dir & "\" & SaveFileName)
                 Response.ContentType = "application/octet-stream"
 
                 ' The loop scans backwards for the last '.' and leaves ExtPoint as the number of
@@ -446,6 +444,8 @@ Public Class VelvoMexReadDetail
                     BaseName = SaveFileName
                     ExtName = ""
                 End If
+                BaseDir = CStr(Session("DBPath") & "\SAttachSave\" & Dir)
+                SaveFileName = CStr(Session("DBPath") & "\SAttachSave\" & Dir & "\" & SaveFileName)
                 ' Response.End ends the request by raising ThreadAbortException. Any other failure
                 ' in the path check or WriteFile falls into the empty Catch, and the postback
                 ' simply redisplays the page.
@@ -458,6 +458,8 @@ Public Class VelvoMexReadDetail
                         ' as it stands.
                         Response.AddHeader("Content-Disposition", "attachment; filename=" & HttpUtility.UrlEncode(BaseName) & ExtName)
                         Response.WriteFile(SaveFileName)
+                        Response.Flush()
+                        Response.SuppressContent = True
                         Response.End()
                     End If
                 Catch ex As Exception
@@ -510,8 +512,6 @@ Public Class VelvoMexReadDetail
                 .LogWk(3) = SaveFileName
                 .LogSelectInsert(.UserInfo.UID, .UserInfo.Name, 15, "4003", 3, .LogWk, "4103")
 
-                BaseDir = CStr(Session("DBPath") & "\RAttachSave\" & Dir)
-                SaveFileName = CStr(Session("DBPath") & "\RAttachSave\" & Dir & "\" & SaveFileName)
                 Response.ContentType = "application/octet-stream"
 
                 Len = SaveFileName.Length
@@ -529,10 +529,14 @@ Public Class VelvoMexReadDetail
                     BaseName = SaveFileName
                     ExtName = ""
                 End If
+                BaseDir = CStr(Session("DBPath") & "\RAttachSave\" & Dir)
+                SaveFileName = CStr(Session("DBPath") & "\RAttachSave\" & Dir & "\" & SaveFileName)
                 Try
                     If IsInsideFolder(BaseDir, SaveFileName) Then
                         Response.AddHeader("Content-Disposition", "attachment; filename=" & HttpUtility.UrlEncode(BaseName) & ExtName)
                         Response.WriteFile(SaveFileName)
+                        Response.Flush()
+                        Response.SuppressContent = True
                         Response.End()
                     End If
                 Catch ex As Exception

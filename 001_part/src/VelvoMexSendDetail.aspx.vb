@@ -568,7 +568,7 @@ Partial Class VelvoMexSendDetail
             Else
                 Wstr = Wstr & "閲覧期限,期限なし" & vbCrLf
             End If
-            Wstr = Wstr & "閲覧開始日," & .DataInfoPickUp.WarningDate.Year.ToString & "年" & .DataInfoPickUp.WarningDate.Month.ToString & "月" & .DataInfoPickUp.WarningDate.Day.ToString & "日" & vbCrLf
+            Wstr = Wstr & "警告開示日," & .DataInfoPickUp.WarningDate.Year.ToString & "年" & .DataInfoPickUp.WarningDate.Month.ToString & "月" & .DataInfoPickUp.WarningDate.Day.ToString & "日" & vbCrLf
             Wstr = Wstr & "返信要求種別,"
             Select Case .DataInfoPickUp.ResponseFlag
                 Case 0
@@ -664,8 +664,10 @@ Partial Class VelvoMexSendDetail
             Response.AddHeader("Content-Disposition", "attachment; filename=" & System.Web.HttpUtility.UrlEncode(txtSave.Text) & ".csv")
             enc = System.Text.Encoding.GetEncoding("Shift-JIS")
             Response.BinaryWrite(enc.GetBytes(Wstr))
-            ' Response.End stops the page here, so only the Shift-JIS CSV bytes reach the client
-            ' and no page markup is appended.
+            ' The CSV bytes are sent and further content suppressed before Response.End stops the
+            ' page, so no page markup is appended.
+            Response.Flush()
+            Response.SuppressContent = True
             Response.End()
 
         End With
@@ -736,12 +738,11 @@ Partial Class VelvoMexSendDetail
                         .LogWk(2) = .DataInfoPickUp.Subject
                         .LogWk(3) = AttachFileName
                         Call .LogSelectInsert(.UserInfo.UID, .UserInfo.Name, 11, "3004", 3, .LogWk, "3104")
-                        AttachFileName = CType(Session("DBPath") & "\ResAttachFile\" & .ResponseInfoTBL(i).ResponseNo.ToString & "\" & AttachFileName, String)
                         Response.ContentType = "application/octet-stream"
                         j = AttachFileName.Length
                         ExtName = ""
                         k = 0
-                        ' This scans the full path from the end for the last "." and sets k to the
+                        ' This scans the file's own name from the end for the last "." and sets k to the
                         ' number of characters before it. For "a.b.pdf" (length 7) the dot is
                         ' found at j=4, so k=3, FileName is "a.b" and ExtName is ".pdf".
                         For j = 1 To AttachFileName.Length
@@ -759,6 +760,7 @@ Partial Class VelvoMexSendDetail
                             FileName = AttachFileName
                             ExtName = ""
                         End If
+                        AttachFileName = CType(Session("DBPath") & "\ResAttachFile\" & .ResponseInfoTBL(i).ResponseNo.ToString & "\" & AttachFileName, String)
 
                         Try
                             ' Only the name part is URL-encoded; the extension is appended as it
@@ -766,8 +768,10 @@ Partial Class VelvoMexSendDetail
                             Response.AddHeader("Content-Disposition", "attachment; filename=" & System.Web.HttpUtility.UrlEncode(FileName) & ExtName)
                             Response.WriteFile(AttachFileName)
                             ' Response.End raises ThreadAbortException. The empty Catch does not
-                            ' stop it, because that exception is rethrown when the handler ends,
-                            ' so no page markup follows the file.
+                            ' stop it, because that exception is rethrown when the handler ends;
+                            ' SuppressContent keeps page markup from following the file.
+                            Response.Flush()
+                            Response.SuppressContent = True
                             Response.End()
                         Catch ex As Exception
                         End Try

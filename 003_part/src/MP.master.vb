@@ -2262,7 +2262,7 @@ Class MP
                                 ReDim Preserve ReadDataInfoTBL(RecCount)
                             End If
                             ReadDataInfoTBL(RecCount) = ReadDataInfoPickUp
-                        ElseIf ReadDataInfoPickUp.ERead.Date > DateTime.Now.Date Or ReadDataInfoPickUp.InfiniteRead = True Or ReadDataInfoPickUp.ReadMark = False Then      ' 期限切れで、かつ未だ読んでいないデータと期限がまだのデータを表示
+                        ElseIf ReadDataInfoPickUp.ERead.Date >= DateTime.Now.Date Or ReadDataInfoPickUp.InfiniteRead = True Or ReadDataInfoPickUp.ReadMark = False Then      ' 期限切れで、かつ未だ読んでいないデータと期限がまだのデータを表示
                             RecCount = RecCount + 1
                             If RecCount = 1 Then
                                 ReDim ReadDataInfoTBL(RecCount)

@@ -19,10 +19,12 @@ Public Class ReadTests
     Private Class Page
         Public Url As String
         Public Html As String
+        Public Disposition As String    ' the Content-Disposition header of a download
     End Class
 
     Private Function Answer(r As HttpResponseMessage) As Page
-        Return New Page With {.Url = r.RequestMessage.RequestUri.AbsolutePath, .Html = r.Content.ReadAsStringAsync().Result}
+        Return New Page With {.Url = r.RequestMessage.RequestUri.AbsolutePath, .Html = r.Content.ReadAsStringAsync().Result,
+                              .Disposition = CStr(r.Content.Headers.ContentDisposition?.ToString())}
     End Function
 
     Private Function [Get](c As HttpClient, name As String) As Page
@@ -103,10 +105,12 @@ Public Class ReadTests
         Assert.Equal(1, N("VelvoMex4", "SELECT COUNT(*) FROM AddresseeInfo WHERE DataNo = " & no & " AND ReadMark = TRUE"))
         Assert.Equal(1, N("VelvoMex5", "SELECT COUNT(*) FROM LogFile WHERE LogCode = '4001' AND UID = '100001'"))
 
-        ' The sent file and the reply template download. (Under load Mono's Response.End now and then
-        ' completes the request without ending the page, which then follows the file.)
-        Assert.StartsWith("SAttach of Notice1", Post(c, detail, "ButtonAttachSave", {}).Html)
-        Assert.StartsWith("RAttach of Notice1", Post(c, detail, "ButtonRAttachSave", {}).Html)
+        ' The sent file and the reply template download under their own names, with nothing after them.
+        For Each kind In {"SAttach", "RAttach"}
+            Dim got = Post(c, detail, "Button" & kind.TrimStart("S"c) & "Save", {})
+            Assert.Equal(kind & " of Notice1", got.Html)
+            Assert.Equal("attachment; filename=" & kind & ".txt", got.Disposition)
+        Next
 
         detail = Post(c, detail, "ButtonResAttach", {}, "answer.txt")
         Assert.Contains("answer.txt</option>", detail.Html)
@@ -142,6 +146,8 @@ Public Class ReadTests
         Send("100002", "S-a", eread:=3)
         Send("100002", "S-b", eread:=-1)
         Send("100002", "S-later", sread:=1)
+        ' Read, and open to its last day, today: still listed.
+        W.Sql("VelvoMex4", "UPDATE AddresseeInfo SET ReadMark = TRUE WHERE DataNo = " & Send("100002", "S-today", eread:=0))
         Send("000000", "S-own", from:="100002")
         Dim c = W.Client()
         LogIn(c, "100002")
@@ -149,6 +155,7 @@ Public Class ReadTests
         Dim list = [Get](c, "VelvoMexReadList.aspx")
         ' Not yet open: left out. Expired and unread: shown (ExpireDateDisp), first by end date.
         Assert.DoesNotContain("S-later", list.Html)
+        Assert.Contains("S-today", list.Html)
         Assert.Matches("(?s)S-b.*期限切れ.*S-a.*S-c", list.Html)
         Assert.Contains("Msg3059", Click(c, list, "S-b", "Detail").Html)
 

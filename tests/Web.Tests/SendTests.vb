@@ -22,10 +22,12 @@ Public MustInherit Class SendPages
     Protected Class Page
         Public Url As String
         Public Html As String
+        Public Disposition As String    ' the Content-Disposition header of a download
     End Class
 
     Protected Function Load(r As HttpResponseMessage) As Page
-        Return New Page With {.Url = r.RequestMessage.RequestUri.AbsolutePath, .Html = r.Content.ReadAsStringAsync().Result}
+        Return New Page With {.Url = r.RequestMessage.RequestUri.AbsolutePath, .Html = r.Content.ReadAsStringAsync().Result,
+                              .Disposition = CStr(r.Content.Headers.ContentDisposition?.ToString())}
     End Function
 
     Protected Function [Get](c As HttpClient, name As String) As Page
@@ -189,27 +191,29 @@ Public Class SendTests
         Dim shown = Post(c, page, "", GridButton(page, "User-u1", "返信文"))
         Assert.Contains("reply of u1", shown.Html)
         Assert.DoesNotContain("reply of u1", Post(c, shown, "ButtonClose").Html)
-        ' The second responder's file is listed and downloaded.
+        ' The second responder's file is listed and downloaded under its own name, with nothing after it.
         Dim files = Post(c, page, "", GridButton(page, "User-u2", "返信添付"))
         Assert.Contains("r-u2.txt", files.Html)
-        ' (Under Mono, Response.End now and then lets the page render after the file: a race in its pipeline.)
-        Assert.StartsWith("file of u2", Post(c, files, "ButtonResSave").Html)
+        Dim got = Post(c, files, "ButtonResSave")
+        Assert.Equal("file of u2", got.Html)
+        Assert.Equal("attachment; filename=r-u2.txt", got.Disposition)
         ' The CSV export.
         Dim csv = c.PostAsync(W.BaseUrl & "VelvoMexSendDetail.aspx", New FormUrlEncodedContent(Form(page, "ButtonSave", {}))).Result
         Dim csvText = Text.Encoding.GetEncoding("Shift-JIS").GetString(csv.Content.ReadAsByteArrayAsync().Result)
         Assert.Contains("Subject,Notice1", csvText)
         Assert.Contains("reply of u1", csvText)
+        Assert.Contains("警告開示日,", csvText)
     End Sub
 
-    ' Send rights on, per section: the right file of the user's section 0000 lets its column G1 send to 0000
-    ' only; a right file that cannot be read gives no right (Msg3048).
+    ' Send rights on, per section: the right file of the user's section 0000 (UTF-8 without a mark, the platform's
+    ' encoding under Mono, as 004 checks it) lets its column 送信 send to 0000 only; a right file that cannot be read gives no right (Msg3048).
     <Fact>
     Sub SendRightsComeFromTheRightFile()
-        File.WriteAllText(Path.Combine(W.DBPath, "rights.csv"), "#CODE,G1" & vbCrLf & "0000,1" & vbCrLf & "X000," & vbCrLf)
+        File.WriteAllText(Path.Combine(W.DBPath, "rights.csv"), "#CODE,送信" & vbCrLf & "0000,○" & vbCrLf & "X000," & vbCrLf)
         W.Sql("VelvoMex1", "UPDATE ControlInfo SET AllRight = TRUE, IndRight = TRUE, RightMethod = TRUE")
         Try
             For Each f In {"rights.csv", "missing.csv"}
-                W.Sql("VelvoMex2", "UPDATE IndSectionInfo SET IRightFName = '" & f & "', IRightColCode = 'G1' WHERE SCode = '0000'")
+                W.Sql("VelvoMex2", "UPDATE IndSectionInfo SET IRightFName = '" & f & "', IRightColCode = '送信' WHERE SCode = '0000'")
                 Dim c = W.Client()
                 Dim page = Post(c, Compose(c), "ButtonAddressee")
                 If f = "rights.csv" Then
