@@ -206,7 +206,8 @@ Public Class SendTests
     End Sub
 
     ' Send rights on, per section: the right file of the user's section 0000 (UTF-8 without a mark, the platform's
-    ' encoding under Mono, as 004 checks it) lets its column 送信 send to 0000 only; a right file that cannot be read gives no right (Msg3048).
+    ' encoding under Mono, as 004 checks it) lets its column 送信 send to 0000 only; a right file that cannot be read
+    ' gives no right (Msg3048).
     <Fact>
     Sub SendRightsComeFromTheRightFile()
         File.WriteAllText(Path.Combine(W.DBPath, "rights.csv"), "#CODE,送信" & vbCrLf & "0000,○" & vbCrLf & "X000," & vbCrLf)
