@@ -11,6 +11,7 @@ if ! lpstat -p PDF >/dev/null 2>&1; then
     lpadmin -d PDF
 fi
 dotnet build VelvoMex.sln
+mkdir -p ~/Desktop   # Mono's save dialog saves nothing while ~/Desktop is missing (README, log file out)
 # One display for all tests; Xvfb writes its number once it accepts clients.
 Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>/tmp/velvomex-xvfb.$$ &
 XVFB=$!
