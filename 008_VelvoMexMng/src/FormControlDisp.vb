@@ -69,16 +69,7 @@ Public Class FormControlDisp
     ' One page per call; nChrPos keeps the characters of PrintData already printed.
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Static nChrPos As Integer
-        Dim fnt As New Font("MS明朝", 10.5)
-        Dim sfmt As New StringFormat(StringFormatFlags.LineLimit)
-        Dim nCharCnt As Integer
-        Dim nLinesFilled As Integer
-
-        e.Graphics.MeasureString(Mid(PrintData, nChrPos + 1), fnt, e.MarginBounds.Size, sfmt, nCharCnt, nLinesFilled)
-        e.Graphics.DrawString(Mid(PrintData, nChrPos + 1), fnt, Brushes.Black, e.MarginBounds, sfmt)
-        nChrPos += nCharCnt
-        e.HasMorePages = nChrPos < PrintData.Length
-        If Not e.HasMorePages Then nChrPos = 0
+        PrintDataPage(e, nChrPos)
     End Sub
 
 End Class

@@ -114,35 +114,11 @@ Public Class FormIndSectionDisp
     End Sub
 
     ''' <summary>
-    ''' One page of PrintData per call, as FormUserDisp prints; printCount keeps the characters already printed.
+    ''' One page of PrintData per call; printCount keeps the characters already printed.
     ''' </summary>
     Private Sub pdoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Static printCount As Integer
-        Dim printFont As New Font("MS明朝", 10.5!)
-        Dim nChars As Integer
-        Dim nLines As Integer
-        Dim pageSetting As Printing.PageSettings = PrintDocument1.DefaultPageSettings
-        Dim paperHeight As Integer = pageSetting.PaperSize.Height - pageSetting.Margins.Top - pageSetting.Margins.Bottom
-        Dim paperWidth As Integer = pageSetting.PaperSize.Width - pageSetting.Margins.Left - pageSetting.Margins.Right
-        Dim sf As New StringFormat(StringFormatFlags.LineLimit)
-
-        If pageSetting.Landscape Then
-            Dim tmp As Integer = paperHeight
-            paperHeight = paperWidth
-            paperWidth = tmp
-        End If
-
-        e.Graphics.MeasureString(Mid(PrintData, printCount + 1), printFont, New SizeF(paperWidth, paperHeight), sf, nChars, nLines)
-        e.Graphics.DrawString(Mid(PrintData, printCount + 1), printFont, Brushes.Black, _
-                              New RectangleF(pageSetting.Margins.Left, pageSetting.Margins.Top, paperWidth, paperHeight), sf)
-        printCount = printCount + nChars
-
-        If printCount >= PrintData.Length Then
-            e.HasMorePages = False
-            printCount = 0
-        Else
-            e.HasMorePages = True
-        End If
+        PrintDataPage(e, printCount)
     End Sub
 
 End Class

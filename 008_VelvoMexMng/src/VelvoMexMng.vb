@@ -385,6 +385,23 @@ Module VelvoMexMng
     End Sub
 
     '*******************************************************************************
+    '*  PrintData の一ページ分の印刷（一覧・ログの表示画面の PrintPage から呼ぶ）
+    '*  Pos     : (IO) 印刷済みの文字数（最後のページの後は 0 に戻る）
+    '*******************************************************************************
+    Sub PrintDataPage(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef Pos As Integer)
+        Dim fnt As New Font("MS明朝", 10.5)
+        Dim sfmt As New StringFormat(StringFormatFlags.LineLimit)
+        Dim nCharCnt As Integer
+        Dim nLinesFilled As Integer
+
+        e.Graphics.MeasureString(Mid(PrintData, Pos + 1), fnt, e.MarginBounds.Size, sfmt, nCharCnt, nLinesFilled)
+        e.Graphics.DrawString(Mid(PrintData, Pos + 1), fnt, Brushes.Black, e.MarginBounds, sfmt)
+        Pos += nCharCnt
+        e.HasMorePages = Pos < PrintData.Length
+        If Not e.HasMorePages Then Pos = 0
+    End Sub
+
+    '*******************************************************************************
     '*  プロセス起動確認
     '*******************************************************************************
     Function ProcessAliveCheck(ByRef myName As String, ByVal ExeLength As Integer, ByRef ProcessID As Integer) As Boolean
