@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 Imports System.IO
 Imports Xunit
 
@@ -93,16 +92,6 @@ Public Class DataTests
     Private Shared Function Work(Of T As Form)(act As Action(Of T)) As Action(Of Form)
         Return Sub(f) act(CType(f, T))
     End Function
-
-    ' The list screens' print: the pages are rendered (a preview controller in place of the printer) after the
-    ' print dialog's OK.
-    Private Shared Pages As Integer
-    Private Shared Sub Preview(doc As PrintDocument)
-        Dim c As New PreviewPrintController()
-        Pages = 0
-        doc.PrintController = c
-        AddHandler doc.EndPrint, Sub(s, e) Pages = c.GetPreviewPageInfo().Length
-    End Sub
 
     ' The double-click on a row's mark cell, as the user marks a notice to recover.
     Private Shared Sub Mark(g As DataGridView, row As Integer)

@@ -6,7 +6,9 @@
 '                    PerformClick inside a MsgBoxAnswer for the boxes and dialogs they open.
 '   SaveControl()    : writes the global ControlInfo back (e.g. ModeStatue = False, offline, for the guarded jobs).
 '   Inside(f)        : whether the form's controls all lie inside its window.
+'   Preview(doc)     : a print rendered by a preview controller; Pages counts its pages.
 '   Forms            : the program's default form instances (My.Forms of VelvoMexMng), as its code calls them.
+Imports System.Drawing.Printing
 Imports System.IO
 Imports Xunit
 
@@ -46,6 +48,15 @@ Friend Module MngFixture
         Assert.True(DBOpen(cn1, "VelvoMex1", "t6"))
         ControlWrite(ControlInfo)
         Assert.True(DBClose(cn1, "t7"))
+    End Sub
+
+    ' The pages a print renders (a preview controller in place of the printer), counted at its end.
+    Public Pages As Integer
+    Sub Preview(doc As PrintDocument)
+        Dim c As New PreviewPrintController()
+        Pages = 0
+        doc.PrintController = c
+        AddHandler doc.EndPrint, Sub(s, e) Pages = c.GetPreviewPageInfo().Length
     End Sub
 
     ' True when every control of the form lies inside its window (Mono scales a form's controls as it opens).

@@ -79,7 +79,6 @@ Public Class SectionTests
 
     ' The print dialog's OK, then the pages rendered by a preview controller in place of the printer's (Mono's dialog
     ' sets the document's controller on OK).
-    Private Shared Pages As Integer
     Private Shared Function PrintOK(doc As PrintDocument) As Action(Of Form)
         Pages = 0
         AddHandler doc.EndPrint, Sub(s, e) Pages = CType(doc.PrintController, PreviewPrintController).GetPreviewPageInfo().Length

@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Reflection
 Imports Xunit
@@ -10,15 +9,6 @@ Public Class SettingsTests
     Private Shared Function Logs(code As String, Optional where As String = "") As Integer
         Return Rows("VelvoMex5", "LogFile", $"LogCode = '{code}'" & where)
     End Function
-
-    ' The pages a print renders (a preview controller in place of the printer), counted at its end.
-    Private Shared Pages As Integer
-    Private Shared Sub Preview(doc As PrintDocument)
-        Dim c As New PreviewPrintController()
-        Pages = 0
-        doc.PrintController = c
-        AddHandler doc.EndPrint, Sub(s, e) Pages = c.GetPreviewPageInfo().Length
-    End Sub
 
     ' A setting form opened by its control-tab button: what it shows on load is noted (look), the controls are changed
     ' as a user changes them, 設定 is clicked and its boxes are answered (Yes, OK). Then the stored ControlInfo is

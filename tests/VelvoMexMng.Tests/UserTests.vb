@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Reflection
 Imports Xunit
@@ -213,12 +212,9 @@ Public Class UserTests
             User("u01", "X000")
             User("u02", "0000", closed:=True)
             Dim listed = ""
-            Dim pages = 0
             Using a As New MsgBoxAnswer(Work(Of FormUserDisp)(Sub(f)
                                                                   listed = f.DGVUser(0, 1).Value & "," & f.DGVUser(4, 1).Value & "," & f.ButtonSelect.Visible & "," & Inside(f)
-                                                                  Dim c As New PreviewPrintController()
-                                                                  f.PrintDocument1.PrintController = c
-                                                                  AddHandler f.PrintDocument1.EndPrint, Sub(s, e) pages = c.GetPreviewPageInfo().Length
+                                                                  Preview(f.PrintDocument1)
                                                                   MsgBoxAnswer.Click(f, "ユーザ情報印刷")
                                                               End Sub), "OK", "戻る")
                 Tab(m).ButtonUserDisp.PerformClick()
@@ -227,7 +223,7 @@ Public Class UserTests
             Assert.Equal("u01," & StoredSectionName("X000") & ",False,True", listed)
             Assert.Contains("UID = u01", PrintData)
             Assert.DoesNotContain("u02", PrintData)
-            Assert.Equal(1, pages)
+            Assert.Equal(1, Pages)
             Assert.Equal(1, Logs("1610"))
         End Using
     End Sub
