@@ -1170,7 +1170,11 @@ Class MP
         If Session("InfiniteRead") = Nothing Then
             Session("InfiniteRead") = "N"
         End If
-        Session("ReadFirst") = Integer.Parse(System.Configuration.ConfigurationManager.AppSettings("ReadFirst"))         ' 既定の表示期間
+        Wstr = System.Configuration.ConfigurationManager.AppSettings("ReadFirst")
+        Session("ReadFirst") = Nothing
+        If Wstr <> "" Then
+            Session("ReadFirst") = Integer.Parse(Wstr)         ' 既定の表示期間
+        End If
         If Session("ReadFirst") = Nothing Then
             Session("ReadFirst") = 8
         End If
@@ -1623,14 +1627,14 @@ Class MP
             Exit Sub
         End If
         Dim Wcnt As Integer
-        If RecordCountGet(cn, cmd, dr, "VelvoMex2", "UserInfo", "UID= '" & UID & "'", Wcnt) = False Then
+        If RecordCountGet(cn, cmd, dr, "VelvoMex2", "UserInfo", "UID= '" & SqlText(UID) & "'", Wcnt) = False Then
             Rcode = "2011"
             WkBoolean = DBClose(cn)
             Exit Sub
         End If
         If Wcnt = 1 Then
             Wcnt = 0
-            If RecordGet(cn, cmd, dr, "VelvoMex2", "UserInfo", "UID= '" & UID & "'", Wcnt) = False Then
+            If RecordGet(cn, cmd, dr, "VelvoMex2", "UserInfo", "UID= '" & SqlText(UID) & "'", Wcnt) = False Then
                 Rcode = "2012"
                 WkBoolean = DBClose(cn)
                 Exit Sub
@@ -1805,22 +1809,22 @@ Class MP
         Values = ""
         Values = Values & "'" & Format(UserInfoWk.EntryDate) & "', "                  ' EntryDate
         If UserInfoWk.UID <> "" Then
-            Values = Values & "'" & UserInfoWk.UID & "', "                            ' UID
+            Values = Values & "'" & SqlText(UserInfoWk.UID) & "', "                            ' UID
         Else
             Values = Values & "NULL, "                                                ' UID
         End If
         If UserInfoWk.PWD <> "" Then
-            Values = Values & "'" & UserInfoWk.PWD & "', "                            ' PWD
+            Values = Values & "'" & SqlText(UserInfoWk.PWD) & "', "                            ' PWD
         Else
             Values = Values & "NULL, "                                               ' PWD
         End If
         If UserInfoWk.Name <> "" Then
-            Values = Values & "'" & UserInfoWk.Name & "', "                           ' Name
+            Values = Values & "'" & SqlText(UserInfoWk.Name) & "', "                           ' Name
         Else
             Values = Values & "NULL, "                                                ' Name
         End If
         If UserInfoWk.Role <> "" Then
-            Values = Values & "'" & UserInfoWk.Role & "', "                           ' Role
+            Values = Values & "'" & SqlText(UserInfoWk.Role) & "', "                           ' Role
         Else
             Values = Values & "NULL, "                                               ' Role
         End If
@@ -1830,33 +1834,33 @@ Class MP
             Values = Values & "FALSE, "
         End If
         If UserInfoWk.SCode <> "" Then
-            Values = Values & "'" & UserInfoWk.SCode & "', "                          ' SCode
+            Values = Values & "'" & SqlText(UserInfoWk.SCode) & "', "                          ' SCode
         Else
             Values = Values & "NULL, "                                                ' SCode
         End If
         Values = Values & Format(UserInfoWk.DOB) & ", "                               ' DOB
         If UserInfoWk.Addr <> "" Then
-            Values = Values & "'" & UserInfoWk.Addr & "', "
+            Values = Values & "'" & SqlText(UserInfoWk.Addr) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UserInfoWk.TelNo <> "" Then
-            Values = Values & "'" & UserInfoWk.TelNo & "', "
+            Values = Values & "'" & SqlText(UserInfoWk.TelNo) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UserInfoWk.Free <> "" Then
-            Values = Values & "'" & UserInfoWk.Free & "', "                           ' Free
+            Values = Values & "'" & SqlText(UserInfoWk.Free) & "', "                           ' Free
         Else
             Values = Values & "NULL, "                                                ' Free
         End If
         If UserInfoWk.DAddr <> "" Then
-            Values = Values & "'" & UserInfoWk.DAddr & "', "                          ' DAddr
+            Values = Values & "'" & SqlText(UserInfoWk.DAddr) & "', "                          ' DAddr
         Else
             Values = Values & "NULL, "                                                ' DAddr
         End If
         If UserInfoWk.RAddr <> "" Then
-            Values = Values & "'" & UserInfoWk.RAddr & "', "                          ' RAddr
+            Values = Values & "'" & SqlText(UserInfoWk.RAddr) & "', "                          ' RAddr
         Else
             Values = Values & "NULL, "                                                ' RAddr
         End If
@@ -1868,7 +1872,7 @@ Class MP
         Values = Values & "'" & Format(UserInfoWk.Closedate) & "', "                  ' CloseDate
         Values = Values & Format(UserInfoWk.Question) & ", "
         If UserInfoWk.Answer <> "" Then
-            Values = Values & "'" & UserInfoWk.Answer & "', "
+            Values = Values & "'" & SqlText(UserInfoWk.Answer) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -1905,6 +1909,10 @@ Class MP
         End If
 
     End Sub
+
+    Private Function SqlText(ByVal Text As String) As String
+        Return Text.Replace("'", "''")
+    End Function
 
     Sub UserInfoUpdate(ByRef cn As System.Data.OleDb.OleDbConnection, ByRef cmd As System.Data.OleDb.OleDbCommand, ByRef dr As System.Data.OleDb.OleDbDataReader, ByVal UID As String, ByRef UserInfoWk As UserInfo_STR, ByRef Rcode As String)
 
@@ -2233,6 +2241,7 @@ Class MP
                         AddrRcnt = 0
                         ResponseInfoGetByDataNoAndUID(cn2, cmd2, dr2, ReadDataInfoPickUp.DataNo, UID, AddrRcnt, RCode)  ' 返信Sequence
                         If RCode <> "" Then
+                            WkBoolean = DBClose(Cn)
                             Exit Sub
                         End If
                         If AddrRcnt > 0 Then
@@ -2988,7 +2997,7 @@ Class MP
 
         Fields = "Subject, UID, Name, SenderName, SendingDate, Message, SRead, ERead, WarnningDate, ResPonseFlag, AttachCount, RAtachCount, DelMark, InfiniteRead, ReReadK, NonSave, MailRequest, MailNotice"
         If DataInfoWk.Subject <> "" Then
-            Values = "'" & DataInfoWk.Subject & "', "
+            Values = "'" & SqlText(DataInfoWk.Subject) & "', "
         Else
             Values = "NULL, "
         End If
@@ -3009,7 +3018,7 @@ Class MP
         End If
         Values = Values & "'" & Format(DataInfoWk.SendingDate) & "', "
         If DataInfoWk.Message <> "" Then
-            Values = Values & "'" & DataInfoWk.Message & "', "
+            Values = Values & "'" & SqlText(DataInfoWk.Message) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -3493,15 +3502,20 @@ Class MP
     End Sub
 
     Function DBOpen(ByRef cn As System.Data.OleDb.OleDbConnection, ByVal DBName As String) As Boolean
+        Dim Locked As Boolean = False
 
         Try
             DBPath = Session("DBPath")
             Ext = Session("Ext")
             cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='<DB_PASSWORD>';Data Source=" & DBPath & "\" & DBName & "." & Ext
             DBLock(DBPath, DBName, "Open")
+            Locked = True
             cn.Open()
             Return True
         Catch
+            If Locked Then
+                DBLock(DBPath, DBName, "Close")
+            End If
             Return False
         End Try
     End Function
@@ -3819,6 +3833,7 @@ Class MP
             If LogGet(cn, cmd, dr, DBName, TableName, "", Cnt) = True Then
 
                 Where = "LogNo = " & Format(dr.GetInt32(0))
+                dr.Close()
                 If LogDelete(cn, cmd, dr, DBName, TableName, Where) = True Then
 
                     Dim JetEng As New JRO.JetEngine
@@ -3830,6 +3845,7 @@ Class MP
                     dest = DBPath & "\" & "NewVelvomex5" & "." & Ext
                     dsource = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='<DB_PASSWORD>';Data Source=" & src
                     ddest = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='<DB_PASSWORD>';Data Source=" & dest
+                    cn.Close()
                     ' 移動先ファイルを削除
                     System.IO.File.Delete(dest)
                     ' データベースのコンパクト化で圧縮し、削除状態を解除
@@ -3838,6 +3854,7 @@ Class MP
                     System.IO.File.Copy(dest, src, True)
                     ' 圧縮されたDBを削除
                     System.IO.File.Delete(dest)
+                    cn.Open()
                     Try
                         If Fields = "" Then
                             cmd = New System.Data.OleDb.OleDbCommand("INSERT INTO " & TableName & " values(" & Values & ")", cn)
