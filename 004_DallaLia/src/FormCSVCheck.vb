@@ -61,6 +61,7 @@ Public Class FormCSVCheck
         Dim CodeLineFlg As Boolean
         Dim Supply() As String
         Dim SupplyNo() As Integer
+        Dim DobVal As Integer
 
         ' フォーマットチェックを行うファイルを選択していなければ処理を抜ける
         If TextFile.Text = "" Then Exit Sub
@@ -440,8 +441,8 @@ Public Class FormCSVCheck
                                     ' Exactly 8 numeric characters are parsed, for example
                                     ' "19991231" gives 19991231. Any other length is an error.
                                     If StrSep(6).Length = 8 Then
-                                        If IsNumeric(StrSep(6)) Then
-                                            .DOB = Integer.Parse(StrSep(6))
+                                        If Integer.TryParse(StrSep(6), DobVal) Then
+                                            .DOB = DobVal
                                         Else
                                             FileClose(FileNum)
                                             System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -792,6 +793,8 @@ TheLast:
             FileClose(FileNum)
             System.Windows.Forms.Cursor.Current = Cursors.Default
             Application.DoEvents()
+            Result = Msg83
+            p = 1
             ' k = 0 means the failure happened before the first line was read, for example when
             ' the file could not be opened, so no line is shown.
             If k <> 0 Then
