@@ -854,108 +854,108 @@ Module DataAccess
     Public Sub ControlWkClear(ByRef CtrlWk As DataArea.ControlInfo_STR)
         ' LisenseInfo1 to 3, SuperPWD, RegName, EvalVersion and EvalCount are not set in this
         ' routine, so they keep whatever value they already held.
-        ControlInfo.AllRight = False
+        CtrlWk.AllRight = False
         '       AllRightMode 0.offline 1.allOn
-        ControlInfo.RightMethod = True
+        CtrlWk.RightMethod = True
         '       RightMethod 0.sectionOriented 1.individual
-        ControlInfo.NRight = True
+        CtrlWk.NRight = True
         '       Normal Right
-        ControlInfo.IndRight = True
+        CtrlWk.IndRight = True
         '       Individual Right
 
-        ControlInfo.MailNotice = False
+        CtrlWk.MailNotice = False
         '       Mail Notice   0.do not    1.do
 
-        ControlInfo.SelfEntry = True
+        CtrlWk.SelfEntry = True
         '       Self User Entry 0.不可 1.可
 
-        ControlInfo.LogLoginout = False
+        CtrlWk.LogLoginout = False
         '       Login/out 0.OFF 1.ON
-        ControlInfo.LogPWDChange = True
+        CtrlWk.LogPWDChange = True
         '       Password Change 0.OFF 1.ON
-        ControlInfo.LogQAChange = True
+        CtrlWk.LogQAChange = True
         '       Q/A Change 0.OFF 1.ON
-        ControlInfo.LogDAddrChange = True
+        CtrlWk.LogDAddrChange = True
         '       Delivery Addr Change 0.OFF 1.ON
-        ControlInfo.LogRAddrChange = True
+        CtrlWk.LogRAddrChange = True
         '       Recieve Addr addr Change 0.OFF 1.ON
-        ControlInfo.LogRoleChange = False
+        CtrlWk.LogRoleChange = False
         '       Role Change 0.OFF 1.ON
 
-        ControlInfo.LogOtherProfileChange = False
+        CtrlWk.LogOtherProfileChange = False
         '       Recieve Other Profile Change 0.OFF 1.ON
 
-        ControlInfo.LogSend = False
+        CtrlWk.LogSend = False
         '       Send 0.OFF 1.ON
-        ControlInfo.LogSendConfirm = False
+        CtrlWk.LogSendConfirm = False
         '       Send Confirm 0.OFF 1.ON
-        ControlInfo.LogResultSave = False
+        CtrlWk.LogResultSave = False
         '       Response Result Save 0.OFF 1.ON
-        ControlInfo.LogAttachResultSave = False
+        CtrlWk.LogAttachResultSave = False
         '       Response Result Save 0.OFF 1.ON
-        ControlInfo.LogSendCancel = False
+        CtrlWk.LogSendCancel = False
         '       Send Cancel 0.OFF 1.ON
 
-        ControlInfo.LogRead = False
+        CtrlWk.LogRead = False
         '       Read Logging 0.OFF 1.ON
-        ControlInfo.LogAttachSave = False
+        CtrlWk.LogAttachSave = False
         '       Attached File save 0.OFF 1.ON
-        ControlInfo.LogResAttachSave = False
+        CtrlWk.LogResAttachSave = False
         '       Response Attache FIle Save 0.OFF 1.ON
-        ControlInfo.LogResponse = False
+        CtrlWk.LogResponse = False
         '       Response Loggin 0.OFF 1.ON
-        ControlInfo.LogAttachResponse = False
+        CtrlWk.LogAttachResponse = False
         '       Response Attache FIle Save 0.OFF 1.ON
-        ControlInfo.LogTimerDelete = False
+        CtrlWk.LogTimerDelete = False
         '       timer delete Loggin 0.OFF 1.ON
-        ControlInfo.LogTimerDelDataDelete = False
+        CtrlWk.LogTimerDelDataDelete = False
         '       data delete Loggin 0.OFF 1.ON
 
-        ControlInfo.TimeLimit = 180
+        CtrlWk.TimeLimit = 180
         '       Time limit
-        ControlInfo.LogTimeLimit = 360
+        CtrlWk.LogTimeLimit = 360
         '       Logging save period(month)
-        ControlInfo.TimerOperationTime = 3
+        CtrlWk.TimerOperationTime = 3
         '       Timer Auto Operation Time
-        ControlInfo.TimerOperationDay = 2
+        CtrlWk.TimerOperationDay = 2
         '       Timer Operation Day
-        ControlInfo.TimerOperationRetry = 60
+        CtrlWk.TimerOperationRetry = 60
         '       Timer Operation Retry Minutes
-        ControlInfo.ExpireDateDisp = True
+        CtrlWk.ExpireDateDisp = True
         '       Expire date display 0.No 1.Yes
-        ControlInfo.DispControl = False
+        CtrlWk.DispControl = False
         '       Condition Display
-        ControlInfo.LoginControl = False
+        CtrlWk.LoginControl = False
         '       Login control 0.off 1.on
 
-        ControlInfo.ModeStatue = True
+        CtrlWk.ModeStatue = True
         '       Mode 0.Evaluation 1.NOrmal
-        ControlInfo.LoginTimeLimit = 60
+        CtrlWk.LoginTimeLimit = 60
         '       time limit unit min
-        ControlInfo.NoActionTimeOut = 3
+        CtrlWk.NoActionTimeOut = 3
         '       No operation  timeout
-        ControlInfo.UserInfoRole = False
-        ControlInfo.UserInfoDOB = False
-        ControlInfo.UserInfoAddr = False
-        ControlInfo.UserInfoTelNo = False
-        ControlInfo.UserInfoDAddr = False
-        ControlInfo.UserInfoRAddr = False
-        ControlInfo.UserInfoQuestion = False
-        ControlInfo.UserInfoAnswer = False
-        ControlInfo.UserInfoFree = False
+        CtrlWk.UserInfoRole = False
+        CtrlWk.UserInfoDOB = False
+        CtrlWk.UserInfoAddr = False
+        CtrlWk.UserInfoTelNo = False
+        CtrlWk.UserInfoDAddr = False
+        CtrlWk.UserInfoRAddr = False
+        CtrlWk.UserInfoQuestion = False
+        CtrlWk.UserInfoAnswer = False
+        CtrlWk.UserInfoFree = False
 
-        ControlInfo.SMTPServer = ""
-        ControlInfo.SenderAddr = ""
+        CtrlWk.SMTPServer = ""
+        CtrlWk.SenderAddr = ""
         '       sender e-mail addr
-        ControlInfo.Reserve1 = ""
-        ControlInfo.Reserve2 = ""
-        ControlInfo.NoAuthSectDisp = False
-        ControlInfo.Other1 = ""
-        ControlInfo.Other2 = False
-        ControlInfo.Other3 = 0
-        ControlInfo.Reserve3 = 0
-        ControlInfo.Reserve4 = False
-        ControlInfo.Reserve5 = ""
+        CtrlWk.Reserve1 = ""
+        CtrlWk.Reserve2 = ""
+        CtrlWk.NoAuthSectDisp = False
+        CtrlWk.Other1 = ""
+        CtrlWk.Other2 = False
+        CtrlWk.Other3 = 0
+        CtrlWk.Reserve3 = 0
+        CtrlWk.Reserve4 = False
+        CtrlWk.Reserve5 = ""
 
     End Sub
     ''' <summary>
