@@ -456,32 +456,32 @@ Module SQLCreate
     Public Sub SectionInfoCSVValues(ByVal CSVData As SectionCSVFmt, ByRef ValuesS As String, ByRef ValuesA As String)
         ValuesS = ""
         If CSVData.ECode <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.ECode & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.ECode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.Name <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.Name & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.Name) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.NRightFName <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.NRightFName & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.NRightFName) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.NRightColCode <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.NRightColCode & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.NRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.IRightFName <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.IRightFName & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.IRightFName) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.IRightColCode <> "" Then
-            ValuesS = ValuesS & "'" & CSVData.IRightColCode & "', "
+            ValuesS = ValuesS & "'" & EscQ(CSVData.IRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
@@ -490,12 +490,12 @@ Module SQLCreate
         ValuesS = ValuesS & "NULL"
 
         If CSVData.SCode <> "" Then
-            ValuesA = ValuesA & "'" & CSVData.SCode & "', "
+            ValuesA = ValuesA & "'" & EscQ(CSVData.SCode) & "', "
         Else
             ValuesA = ValuesA & "NULL, "
         End If
         If CSVData.ECode <> "" Then
-            ValuesA = ValuesA & "'" & CSVData.ECode & "'"
+            ValuesA = ValuesA & "'" & EscQ(CSVData.ECode) & "'"
         Else
             ValuesA = ValuesA & "NULL"
         End If
@@ -682,23 +682,23 @@ Module SQLCreate
         Values = ""
         Values = Values & "'" & Format(UCSV.EntryDate) & "', "
         If UCSV.UID <> "" Then
-            Values = Values & "'" & UCSV.UID & "', "
+            Values = Values & "'" & EscQ(UCSV.UID) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.PWD <> "" Then
-            Values = Values & "'" & UCSV.PWD & "', "
+            Values = Values & "'" & EscQ(UCSV.PWD) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.Name <> "" Then
-            Values = Values & "'" & UCSV.Name & "', "
+            Values = Values & "'" & EscQ(UCSV.Name) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.Role <> "" Then
-            Values = Values & "'" & UCSV.Role & "', "
+            Values = Values & "'" & EscQ(UCSV.Role) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -708,35 +708,35 @@ Module SQLCreate
             Values = Values & "FALSE, "
         End If
         If UCSV.SCode <> "" Then
-            Values = Values & "'" & UCSV.SCode & "', "
+            Values = Values & "'" & EscQ(UCSV.SCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
         Values = Values & "" & Format(UCSV.DOB) & ", "
 
         If UCSV.Addr <> "" Then
-            Values = Values & "'" & UCSV.Addr & "', "
+            Values = Values & "'" & EscQ(UCSV.Addr) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.TelNo <> "" Then
-            Values = Values & "'" & UCSV.TelNo & "', "
+            Values = Values & "'" & EscQ(UCSV.TelNo) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.Free <> "" Then
-            Values = Values & "'" & UCSV.Free & "', "
+            Values = Values & "'" & EscQ(UCSV.Free) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.DAddr <> "" Then
-            Values = Values & "'" & UCSV.DAddr & "', "
+            Values = Values & "'" & EscQ(UCSV.DAddr) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.RAddr <> "" Then
-            Values = Values & "'" & UCSV.RAddr & "', "
+            Values = Values & "'" & EscQ(UCSV.RAddr) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -749,29 +749,29 @@ Module SQLCreate
 
         Values = Values & "" & Format(UCSV.Question) & ", "
         If UCSV.Answer <> "" Then
-            Values = Values & "'" & UCSV.Answer & "', "
+            Values = Values & "'" & EscQ(UCSV.Answer) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.NRightFName <> "" Then
-            Values = Values & "'" & UCSV.NRightFName & "', "
+            Values = Values & "'" & EscQ(UCSV.NRightFName) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.NRightColCode <> "" Then
-            Values = Values & "'" & UCSV.NRightColCode & "', "
+            Values = Values & "'" & EscQ(UCSV.NRightColCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.IRightFName <> "" Then
-            Values = Values & "'" & UCSV.IRightFName & "', "
+            Values = Values & "'" & EscQ(UCSV.IRightFName) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.IRightColCode <> "" Then
-            Values = Values & "'" & UCSV.IRightColCode & "', "
+            Values = Values & "'" & EscQ(UCSV.IRightColCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -783,7 +783,7 @@ Module SQLCreate
             Values = Values & "FALSE, "
         End If
         If UCSV.Reserve3 <> "" Then
-            Values = Values & "'" & UCSV.Reserve3 & "'"
+            Values = Values & "'" & EscQ(UCSV.Reserve3) & "'"
         Else
             Values = Values & "NULL"
         End If
@@ -810,12 +810,12 @@ Module SQLCreate
         End If
 
         If UI.Name <> "" Then
-            Values = Values & "Name = '" & UI.Name & "', "
+            Values = Values & "Name = '" & EscQ(UI.Name) & "', "
         Else
             Values = Values & "Name = NULL, "
         End If
         If UI.Role <> "" Then
-            Values = Values & "Role = '" & UI.Role & "', "
+            Values = Values & "Role = '" & EscQ(UI.Role) & "', "
         Else
             Values = Values & "Role = NULL, "
         End If
@@ -825,35 +825,35 @@ Module SQLCreate
             Values = Values & "Kind = FALSE, "
         End If
         If UI.SCode <> "" Then
-            Values = Values & "SCode = '" & UI.SCode & "', "
+            Values = Values & "SCode = '" & EscQ(UI.SCode) & "', "
         Else
             Values = Values & "SCode = NULL, "
         End If
         Values = Values & "DOB = " & Format(UI.DOB) & ", "
 
         If UI.Addr <> "" Then
-            Values = Values & "Addr = '" & UI.Addr & "', "
+            Values = Values & "Addr = '" & EscQ(UI.Addr) & "', "
         Else
             Values = Values & "Addr = NULL, "
         End If
         If UI.TelNo <> "" Then
-            Values = Values & "TelNo = '" & UI.TelNo & "', "
+            Values = Values & "TelNo = '" & EscQ(UI.TelNo) & "', "
         Else
             Values = Values & "TelNo = NULL, "
         End If
         If UI.Free <> "" Then
-            Values = Values & "Free = '" & UI.Free & "', "
+            Values = Values & "Free = '" & EscQ(UI.Free) & "', "
         Else
             Values = Values & "Free = NULL, "
         End If
         If UI.DAddr <> "" Then
-            Values = Values & "DAddr = '" & UI.DAddr & "', "
+            Values = Values & "DAddr = '" & EscQ(UI.DAddr) & "', "
         Else
             Values = Values & "DAddr = NULL, "
         End If
 
         If UI.RAddr <> "" Then
-            Values = Values & "RAddr = '" & UI.RAddr & "', "
+            Values = Values & "RAddr = '" & EscQ(UI.RAddr) & "', "
         Else
             Values = Values & "RAddr = NULL, "
         End If
@@ -866,29 +866,29 @@ Module SQLCreate
 
         Values = Values & "Question = " & Format(UI.Question) & ", "
         If UI.Answer <> "" Then
-            Values = Values & "Answer = '" & UI.Answer & "', "
+            Values = Values & "Answer = '" & EscQ(UI.Answer) & "', "
         Else
             Values = Values & "Answer = NULL, "
         End If
 
         If UI.NRightFName <> "" Then
-            Values = Values & "NRightFName = '" & UI.NRightFName & "', "
+            Values = Values & "NRightFName = '" & EscQ(UI.NRightFName) & "', "
         Else
             Values = Values & "NRightFName = NULL, "
         End If
         If UI.NRightColCode <> "" Then
-            Values = Values & "NRightColCode = '" & UI.NRightColCode & "', "
+            Values = Values & "NRightColCode = '" & EscQ(UI.NRightColCode) & "', "
         Else
             Values = Values & "NRightColCode = NULL, "
         End If
 
         If UI.IRightFName <> "" Then
-            Values = Values & "IRightFName = '" & UI.IRightFName & "', "
+            Values = Values & "IRightFName = '" & EscQ(UI.IRightFName) & "', "
         Else
             Values = Values & "IRightFName = NULL, "
         End If
         If UI.IRightColCode <> "" Then
-            Values = Values & "IRightColCode = '" & UI.IRightColCode & "', "
+            Values = Values & "IRightColCode = '" & EscQ(UI.IRightColCode) & "', "
         Else
             Values = Values & "IRightColCode = NULL, "
         End If
@@ -900,7 +900,7 @@ Module SQLCreate
             Values = Values & "Reserve2 = FALSE, "
         End If
         If UI.Reserve3 <> "" Then
-            Values = Values & "Reserve3 = '" & UI.Reserve3 & "'"
+            Values = Values & "Reserve3 = '" & EscQ(UI.Reserve3) & "'"
         Else
             Values = Values & "Reserve3 = NULL"
         End If
@@ -909,7 +909,7 @@ Module SQLCreate
     Public Sub RecoverWhere(ByVal UIDF As Boolean, ByVal UID As String, ByVal TermF As Boolean, ByVal FT As Date, ByVal TT As Date, ByRef Where As String)
         Where = ""
         If UIDF = True Then
-            Where = Where & "UID = '" & UID & "'"
+            Where = Where & "UID = '" & EscQ(UID) & "'"
         End If
         If TermF = True Then
             If UIDF And TermF = True Then
@@ -931,7 +931,7 @@ Module SQLCreate
     Public Sub ExpireWhere(ByVal UIDF As Boolean, ByVal UID As String, ByVal TermF As Boolean, ByVal FT As Date, ByVal TT As Date, ByRef Where As String)
         Where = ""
         If UIDF = True Then
-            Where = Where & "UID = '" & UID & "'"
+            Where = Where & "UID = '" & EscQ(UID) & "'"
         End If
         If TermF = True Then
             If UIDF And TermF = True Then
@@ -952,7 +952,7 @@ Module SQLCreate
     End Sub
     '読了点検
     Public Sub ReaderChangeWhere1(ByVal Sw As Integer, ByVal UID As String, ByRef Wh As String)
-        Wh = "UID = '" & UID & "'"
+        Wh = "UID = '" & EscQ(UID) & "'"
         If Sw <> 2 Then
             Wh = Wh & " AND ReadMark = "
         End If
@@ -1002,13 +1002,18 @@ Module SQLCreate
     Public Sub MailSendValues(ByVal MailRequest_Data As MailRequest_STR, ByRef ValuesS As String)
         ValuesS = ""
         ValuesS = ValuesS & "'" & MailRequest_Data.Kind & "', '" & _
-                            MailRequest_Data.Sender & "', '" & _
-                            MailRequest_Data.Subject & "', '" & _
+                            EscQ(MailRequest_Data.Sender) & "', '" & _
+                            EscQ(MailRequest_Data.Subject) & "', '" & _
                             Format(MailRequest_Data.SDate) & "', '" & _
                             Format(MailRequest_Data.EDate) & "', '" & _
                             MailRequest_Data.RAddr & "', " & _
                             Format(MailRequest_Data.DataNo)
     End Sub
+
+    Private Function EscQ(ByVal s As String) As String
+        If s Is Nothing Then Return s
+        Return s.Replace("'", "''")
+    End Function
 
 
 End Module
