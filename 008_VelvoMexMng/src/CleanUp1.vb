@@ -14,6 +14,7 @@ Module CleanUp1
         Dim UserCount As Integer
         Dim UserInx As Integer
         Dim UserRecInx As Integer
+        Dim UserKeepCount As Integer
         Dim RecInx As Integer
         Dim DataCount As Integer
         Dim DataInx As Integer
@@ -121,8 +122,6 @@ Module CleanUp1
                         If AttachInx = 1 Then
                             ' All attachment rows of one posting share the folder named by its
                             ' DataNo, so the folder is removed only on the first pass.
-                            ' DirectoryInfo.Delete throws when the folder is missing, and no
-                            ' handler here catches it.
                             DeleteDirectory(DBPath & "\SAttachSave\" & SAttachFile.DataNo.ToString)
                         End If
                         ' SAttachFileレコードを削除
@@ -380,7 +379,7 @@ Module CleanUp1
         If UserCount > 0 Then
             For UserInx = 1 To UserCount
                 '2014/12/24 ADD--START
-                UserRecInx = 0
+                UserRecInx = UserKeepCount
                 '2014/12/24 ADD--END
 
                 If RecordGet(cn22, cmd22, dr22, "VelvoMex2", "UserInfo", WhereStr4, UserRecInx, "515") = False Then End
@@ -603,6 +602,8 @@ Module CleanUp1
                         Call LogSelectWrite(19, LogFile) ' ReminderId
                     End If
                     '2015/06/01 ADD--END
+                Else
+                    UserKeepCount = UserKeepCount + 1
                 End If
             Next
         End If
@@ -625,11 +626,11 @@ Module CleanUp1
                 ' The path must run past position startSubString + 14, so the folder-name part
                 ' must be at least 16 characters long.
                 If DeleChk.Length > startSubString + 14 Then
-                    If IsNumeric(Mid(DeleChk, startSubString, startSubString + 13)) Then
+                    If IsNumeric(Mid(DeleChk, startSubString, 14)) Then
                         ' The 15th character of that name must be an underscore.
                         If Mid(DeleChk, startSubString + 14, 1) = "_" Then
                             ' ファイルの読み込み/書き込みアクセス権をなしにした後、削除
-                            If System.IO.File.Exists(DeleChk) = True Then
+                            If System.IO.Directory.Exists(DeleChk) = True Then
                                 Try
                                     DeleteDirectory(DeleChk)
                                 Catch ex As Exception
@@ -653,10 +654,10 @@ Module CleanUp1
                 ' フォルダ名整合性チェック
                 DeleChk = CStr(strHabdle)
                 If DeleChk.Length > startSubString + 14 Then
-                    If IsNumeric(Mid(DeleChk, startSubString, startSubString + 13)) Then
+                    If IsNumeric(Mid(DeleChk, startSubString, 14)) Then
                         If Mid(DeleChk, startSubString + 14, 1) = "_" Then
                             ' ファイルの読み込み/書き込みアクセス権をなしにした後、削除
-                            If System.IO.File.Exists(DeleChk) = True Then
+                            If System.IO.Directory.Exists(DeleChk) = True Then
                                 Try
                                     DeleteDirectory(DeleChk)
                                 Catch ex As Exception
@@ -682,10 +683,10 @@ Module CleanUp1
                 ' フォルダ名整合性チェック
                 DeleChk = CStr(strHabdle)
                 If DeleChk.Length > startSubString + 14 Then
-                    If IsNumeric(Mid(DeleChk, startSubString, startSubString + 13)) Then
+                    If IsNumeric(Mid(DeleChk, startSubString, 14)) Then
                         If Mid(DeleChk, startSubString + 14, 1) = "_" Then
                             ' ファイルの読み込み/書き込みアクセス権をなしにした後、削除
-                            If System.IO.File.Exists(DeleChk) = True Then
+                            If System.IO.Directory.Exists(DeleChk) = True Then
                                 Try
                                     DeleteDirectory(DeleChk)
                                 Catch ex As Exception
@@ -801,6 +802,8 @@ Module CleanUp1
     ''' </summary>
     Private Sub DeleteDirectory(ByVal dir As String)
         Dim di As New DirectoryInfo(dir)
+        ' A folder that is already gone leaves nothing to delete.
+        If Not di.Exists Then Exit Sub
         'すべてのファイルの読み込み専用属性をオフにする
         RemoveReadonlyAttribute(di)
         '削除する
