@@ -137,8 +137,8 @@ Public Class FormAbsDel
     '日数テキストボックス・キープレス・イベント
     Private Sub txtDay_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDay.KeyPress
 
-        ' 入力キーが数字なら処理を継続
-        Dim NumCheck As Boolean = Char.IsDigit(e.KeyChar)
+        ' 入力キーが数字またはBackspaceなら処理を継続
+        Dim NumCheck As Boolean = Char.IsDigit(e.KeyChar) OrElse e.KeyChar = ControlChars.Back
 
         If NumCheck = False Then
             e.Handled = True
