@@ -726,6 +726,8 @@ Public Class FormDeleteRecover
             e.HasMorePages = False
             b = 0
         End If
+        fnt.Dispose()
+        sf.Dispose()
     End Sub
 
 End Class
