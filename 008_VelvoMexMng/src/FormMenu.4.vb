@@ -139,6 +139,8 @@ Partial Public Class FormMenu
                 New SizeF(WidthPix, HeightPix), sfmt, nCharCnt, nLinesFilled)
             .Graphics.DrawString(Mid(DataArea.PrintData, nChrPos + 1), fnt, _
                                   Brushes.Black, rectf, sfmt)
+            sfmt.Dispose()
+            fnt.Dispose()
             ' Advance past what this page took. More pages are requested only while characters
             ' remain.
             nChrPos += nCharCnt
