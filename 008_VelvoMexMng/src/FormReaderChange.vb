@@ -47,6 +47,11 @@ Public Class FormReaderChange
             MsgBox(Msg5, , Title1)
             Exit Sub
         End If
+        ' The same reader on both sides would match every rewritten notice again.
+        If String.Compare(txtExReader.Text, txtNewReader.Text, True) = 0 Then
+            MsgBox(Msg103, , Title1)
+            Exit Sub
+        End If
         ' Only a date range is checked for order; the all-period mode ignores the pickers.
         If RbTerm.Checked = True Then
             If DTPFrom.Value.Date > DTPTo.Value.Date Then
