@@ -242,7 +242,7 @@ Public Class FormTimerOperation
 
         ' The stored day uses 0 for every day and 1 to 7 for Sunday to Saturday, while
         ' wk_dayOfWeek uses 0 to 6 for Sunday to Saturday and also 0 for every day.
-        If wk_ControlInfo.TimerOperationDay <> wk_dayOfWeek Then
+        If wk_ControlInfo.TimerOperationDay <> DataArea.ControlInfo.TimerOperationDay Then
             LogFunc.LogWkClear(DataArea.LogFile)
             DataArea.LogFile.LogDate = wk_date
             DataArea.LogFile.LogCode = "1480"
