@@ -689,7 +689,7 @@ Public Class FormUserEdit
         Dim b As Boolean
 
         ' Only typed keys are filtered. ButtonEntry still checks the length and IsNumeric.
-        b = Char.IsDigit(e.KeyChar)     '半角数字１バイトかを調べる
+        b = Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back     '半角数字１バイトかを調べる
         If b = False Then
             e.Handled = True
         End If
