@@ -235,9 +235,9 @@ Module LogFunc
         ' because the upper bound is midnight after Tt; with Ft equal to Tt, that whole day is
         ' covered.
         If Term = False Then
-            Wh &= "LogDate >= #" & Format(Ft.Date) & _
+            Wh &= "LogDate >= #" & Ft.Date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & _
                 "# AND LogDate < #" & _
-                Format(DateAdd(DateInterval.Day, 1, Tt.Date)) & "#"
+                DateAdd(DateInterval.Day, 1, Tt.Date).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "#"
         End If
         ' Kind 0 matches any UID, 1 matches LID, and any other value matches the UID the timer
         ' jobs log under, '00000000'.
@@ -306,9 +306,9 @@ Module LogFunc
 
         Wh = ""
         If Term = False Then
-            Wh &= "LogDate >= #" & Format(Ft.Date) & _
+            Wh &= "LogDate >= #" & Ft.Date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & _
                 "# AND LogDate < #" & _
-                Format(DateAdd(DateInterval.Day, 1, Tt.Date)) & "#"
+                DateAdd(DateInterval.Day, 1, Tt.Date).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "#"
         End If
         If Kind <> 0 Then
             If Wh <> "" Then
