@@ -177,9 +177,9 @@ Module VelvoMexMSnd
                                                 If RecordInsert(cn1, cmd1, dr1, "VelvoMex8", "MailQueue", F, V, "673") = False Then
                                                     End
                                                 End If
-                                                Control = True
-                                                ReadMode = True
                                             End If
+                                            Control = True
+                                            ReadMode = True
                                         End If
                                 End Select
 
@@ -318,11 +318,12 @@ Module VelvoMexMSnd
                 Mm.Body &= Format(SRead.Day, "00") & "日" & ControlChars.CrLf
             End If
 
-            Dim sc As New SmtpClient()
+            Using sc As New SmtpClient()
 
-            sc.Host = ControlInfo.SMTPServer
+                sc.Host = ControlInfo.SMTPServer
 
-            sc.Send(Mm)
+                sc.Send(Mm)
+            End Using
 
             Mm.Dispose()
 
