@@ -1911,7 +1911,7 @@ Class MP
     End Sub
 
     Private Function SqlText(ByVal Text As String) As String
-        Return Text.Replace("'", "''")
+        Return Replace(Text, "'", "''")
     End Function
 
     Sub UserInfoUpdate(ByRef cn As System.Data.OleDb.OleDbConnection, ByRef cmd As System.Data.OleDb.OleDbCommand, ByRef dr As System.Data.OleDb.OleDbDataReader, ByVal UID As String, ByRef UserInfoWk As UserInfo_STR, ByRef Rcode As String)
@@ -1949,22 +1949,22 @@ Class MP
         Values = ""
         Values = Values & "EntryDate = '" & Format(UI.EntryDate) & "', "                  ' EntryDate
         If UI.UID <> "" Then
-            Values = Values & "UID = '" & UI.UID & "', "                            ' UID
+            Values = Values & "UID = '" & SqlText(UI.UID) & "', "                            ' UID
         Else
             Values = Values & "UID = NULL, "                                                ' UID
         End If
         If UI.PWD <> "" Then
-            Values = Values & "PWD = '" & UI.PWD & "', "                            ' PWD
+            Values = Values & "PWD = '" & SqlText(UI.PWD) & "', "                            ' PWD
         Else
             Values = Values & "PWD = NULL, "                                               ' PWD
         End If
         If UI.Name <> "" Then
-            Values = Values & "Name = '" & UI.Name & "', "                           ' Name
+            Values = Values & "Name = '" & SqlText(UI.Name) & "', "                           ' Name
         Else
             Values = Values & "Name = NULL, "                                                ' Name
         End If
         If UI.Role <> "" Then
-            Values = Values & "Role = '" & UI.Role & "', "                           ' Role
+            Values = Values & "Role = '" & SqlText(UI.Role) & "', "                           ' Role
         Else
             Values = Values & "Role = NULL, "                                               ' Role
         End If
@@ -1974,33 +1974,33 @@ Class MP
             Values = Values & "Kind = FALSE, "
         End If
         If UI.SCode <> "" Then
-            Values = Values & "SCode = '" & UI.SCode & "', "                          ' SCode
+            Values = Values & "SCode = '" & SqlText(UI.SCode) & "', "                          ' SCode
         Else
             Values = Values & "SCode = NULL, "                                                ' SCode
         End If
         Values = Values & "DOB = " & Format(UI.DOB) & ", "                               ' DOB
         If UI.Addr <> "" Then
-            Values = Values & "Addr = '" & UI.Addr & "', "
+            Values = Values & "Addr = '" & SqlText(UI.Addr) & "', "
         Else
             Values = Values & "Addr = NULL, "
         End If
         If UI.TelNo <> "" Then
-            Values = Values & "TelNo = '" & UI.TelNo & "', "
+            Values = Values & "TelNo = '" & SqlText(UI.TelNo) & "', "
         Else
             Values = Values & "TelNo = NULL, "
         End If
         If UI.Free <> "" Then
-            Values = Values & "Free = '" & UI.Free & "', "                           ' Free
+            Values = Values & "Free = '" & SqlText(UI.Free) & "', "                           ' Free
         Else
             Values = Values & "Free = NULL, "                                                ' Free
         End If
         If UI.DAddr <> "" Then
-            Values = Values & "DAddr = '" & UI.DAddr & "', "                          ' DAddr
+            Values = Values & "DAddr = '" & SqlText(UI.DAddr) & "', "                          ' DAddr
         Else
             Values = Values & "DAddr = NULL, "                                                ' DAddr
         End If
         If UI.RAddr <> "" Then
-            Values = Values & "RAddr = '" & UI.RAddr & "', "                          ' RAddr
+            Values = Values & "RAddr = '" & SqlText(UI.RAddr) & "', "                          ' RAddr
         Else
             Values = Values & "RAddr = NULL, "                                                ' RAddr
         End If
@@ -2012,7 +2012,7 @@ Class MP
         Values = Values & "Closedate = '" & Format(UI.Closedate) & "', "                  ' CloseDate
         Values = Values & "Question = " & Format(UI.Question) & ", "
         If UI.Answer <> "" Then
-            Values = Values & "Answer = '" & UI.Answer & "', "
+            Values = Values & "Answer = '" & SqlText(UI.Answer) & "', "
         Else
             Values = Values & "Answer = NULL, "
         End If
@@ -2470,13 +2470,13 @@ Class MP
             Values = Values & "NULL, "
         End If
         If ResInfoWk.Name <> "" Then
-            Values = Values & "'" & ResInfoWk.Name & "', "
+            Values = Values & "'" & SqlText(ResInfoWk.Name) & "', "
         Else
             Values = Values & "NULL, "
         End If
         Values = Values & "'" & Format(ResInfoWk.ResponseDate) & "', "
         If ResInfoWk.ResponseMessage <> "" Then
-            Values = Values & "'" & ResInfoWk.ResponseMessage & "', "
+            Values = Values & "'" & SqlText(ResInfoWk.ResponseMessage) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -2563,7 +2563,7 @@ Class MP
 
         Values = ""
         If DI.Subject <> "" Then
-            Values = Values & "Subject = '" & DI.Subject & "', "
+            Values = Values & "Subject = '" & SqlText(DI.Subject) & "', "
         Else
             Values = Values & "Subject = NULL, "
         End If
@@ -2573,18 +2573,18 @@ Class MP
             Values = Values & "UID = NULL, "
         End If
         If DI.Name <> "" Then
-            Values = Values & "Name = '" & DI.Name & "', "
+            Values = Values & "Name = '" & SqlText(DI.Name) & "', "
         Else
             Values = Values & "Name = NULL, "
         End If
         If DI.SenderName <> "" Then
-            Values = Values & "SenderName = '" & DI.SenderName & "', "
+            Values = Values & "SenderName = '" & SqlText(DI.SenderName) & "', "
         Else
             Values = Values & "SenderName = NULL, "
         End If
         Values = Values & "SendingDate = '" & Format(DI.SendingDate) & "', "
         If DI.Message <> "" Then
-            Values = Values & "Message = '" & DI.Message & "', "
+            Values = Values & "Message = '" & SqlText(DI.Message) & "', "
         Else
             Values = Values & "Message = NULL, "
         End If
@@ -3007,12 +3007,12 @@ Class MP
             Values = Values & "NULL, "
         End If
         If DataInfoWk.Name <> "" Then
-            Values = Values & "'" & DataInfoWk.Name & "', "
+            Values = Values & "'" & SqlText(DataInfoWk.Name) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If DataInfoWk.SenderName <> "" Then
-            Values = Values & "'" & DataInfoWk.SenderName & "', "
+            Values = Values & "'" & SqlText(DataInfoWk.SenderName) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -3657,54 +3657,54 @@ Class MP
         Rcode = ""
         ' Log(本体)ファイル書き込み-ロック-
         Fields = "LogDate, LogCode, UID, Name, LogData1, LogData2, LogData3, LogData4, LogData5, LogData6, LogData7, LogData8, LogData9, LogData10"
-        Values = "'" & Format(LogWk.LogDate) & "', '" & LogWk.LogCode & "', '" & LogWk.UID & "', '" & LogWk.Name & "', "
+        Values = "'" & Format(LogWk.LogDate) & "', '" & LogWk.LogCode & "', '" & LogWk.UID & "', '" & SqlText(LogWk.Name) & "', "
         If LogWk.LogData1 <> "" Then
-            Values = Values & "'" & LogWk.LogData1 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData1) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData2 <> "" Then
-            Values = Values & "'" & LogWk.LogData2 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData2) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData3 <> "" Then
-            Values = Values & "'" & LogWk.LogData3 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData3) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData4 <> "" Then
-            Values = Values & "'" & LogWk.LogData4 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData4) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData5 <> "" Then
-            Values = Values & "'" & LogWk.LogData5 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData5) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData6 <> "" Then
-            Values = Values & "'" & LogWk.LogData6 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData6) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData7 <> "" Then
-            Values = Values & "'" & LogWk.LogData7 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData7) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData8 <> "" Then
-            Values = Values & "'" & LogWk.LogData8 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData8) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData9 <> "" Then
-            Values = Values & "'" & LogWk.LogData9 & "', "
+            Values = Values & "'" & SqlText(LogWk.LogData9) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If LogWk.LogData10 <> "" Then
-            Values = Values & "'" & LogWk.LogData10 & "'"
+            Values = Values & "'" & SqlText(LogWk.LogData10) & "'"
         Else
             Values = Values & "NULL"
         End If
@@ -4022,8 +4022,8 @@ Class MP
 
         ValuesS = ""
         ValuesS = ValuesS & "'" & MailRequest_Data.Kind & "', "
-        ValuesS = ValuesS & "'" & MailRequest_Data.Sender & "', "
-        ValuesS = ValuesS & "'" & MailRequest_Data.Subject & "', "
+        ValuesS = ValuesS & "'" & SqlText(MailRequest_Data.Sender) & "', "
+        ValuesS = ValuesS & "'" & SqlText(MailRequest_Data.Subject) & "', "
         ValuesS = ValuesS & "'" & Format(MailRequest_Data.SDate) & "', "
         ValuesS = ValuesS & "'" & Format(MailRequest_Data.EDate) & "', "
         ValuesS = ValuesS & "'" & MailRequest_Data.RAddr & "', "

@@ -576,32 +576,32 @@ Module SQLCreate
         ValuesS = ""
         ValuesA = ""
         If SInfo.SCode <> "" Then
-            ValuesS = ValuesS & "Scode = '" & SInfo.SCode & "', "
+            ValuesS = ValuesS & "Scode = '" & EscQ(SInfo.SCode) & "', "
         Else
             ValuesS = ValuesS & "Scode = NULL, "
         End If
         If SInfo.Name <> "" Then
-            ValuesS = ValuesS & "Name = '" & SInfo.Name & "', "
+            ValuesS = ValuesS & "Name = '" & EscQ(SInfo.Name) & "', "
         Else
             ValuesS = ValuesS & "Name = NULL, "
         End If
         If SInfo.NRightFName <> "" Then
-            ValuesS = ValuesS & "NRightFName = '" & SInfo.NRightFName & "', "
+            ValuesS = ValuesS & "NRightFName = '" & EscQ(SInfo.NRightFName) & "', "
         Else
             ValuesS = ValuesS & "NRightFName = NULL, "
         End If
         If SInfo.NRightColCode <> "" Then
-            ValuesS = ValuesS & "NRightColCode = '" & SInfo.NRightColCode & "', "
+            ValuesS = ValuesS & "NRightColCode = '" & EscQ(SInfo.NRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NRightColCode = NULL, "
         End If
         If SInfo.IRightFName <> "" Then
-            ValuesS = ValuesS & "IRightFName = '" & SInfo.IRightFName & "', "
+            ValuesS = ValuesS & "IRightFName = '" & EscQ(SInfo.IRightFName) & "', "
         Else
             ValuesS = ValuesS & "IRightFName = NULL, "
         End If
         If SInfo.IRightColCode <> "" Then
-            ValuesS = ValuesS & "IRightColCode = '" & SInfo.IRightColCode & "', "
+            ValuesS = ValuesS & "IRightColCode = '" & EscQ(SInfo.IRightColCode) & "', "
         Else
             ValuesS = ValuesS & "IRightColCode = NULL, "
         End If
@@ -612,18 +612,18 @@ Module SQLCreate
             ValuesS = ValuesS & "Reserve2 = FALSE, "
         End If
         If SInfo.Reserve3 <> "" Then
-            ValuesS = ValuesS & "Reserve3 = '" & SInfo.Reserve3 & "'"
+            ValuesS = ValuesS & "Reserve3 = '" & EscQ(SInfo.Reserve3) & "'"
         Else
             ValuesS = ValuesS & "Reserve3 = NULL"
         End If
 
         If AInfo.SCode <> "" Then
-            ValuesA = ValuesA & "SCode = '" & AInfo.SCode & "', "
+            ValuesA = ValuesA & "SCode = '" & EscQ(AInfo.SCode) & "', "
         Else
             ValuesA = ValuesA & "SCode = NULL, "
         End If
         If AInfo.ECode <> "" Then
-            ValuesA = ValuesA & "ECode = '" & AInfo.ECode & "'"
+            ValuesA = ValuesA & "ECode = '" & EscQ(AInfo.ECode) & "'"
         Else
             ValuesA = ValuesA & "ECode = NULL"
         End If
@@ -799,12 +799,12 @@ Module SQLCreate
         Values = ""
         Values = Values & "EntryDate = '" & Format(UI.EntryDate) & "', "
         If UI.UID <> "" Then
-            Values = Values & "UID = '" & UI.UID & "', "
+            Values = Values & "UID = '" & EscQ(UI.UID) & "', "
         Else
             Values = Values & "UID = NULL, "
         End If
         If UI.PWD <> "" Then
-            Values = Values & "PWD = '" & UI.PWD & "', "
+            Values = Values & "PWD = '" & EscQ(UI.PWD) & "', "
         Else
             Values = Values & "PWD = NULL, "
         End If
@@ -965,17 +965,17 @@ Module SQLCreate
     End Sub
     '読了点検の場所
     Public Sub ChangeSetvalues(ByVal Ai As AddresseeInfo_STR, ByRef Sv As String, ByRef Wh As String)
-        Sv = "UID = '" & Ai.UID & "', SCode = '" & Ai.SCode & "'"
+        Sv = "UID = '" & EscQ(Ai.UID) & "', SCode = '" & EscQ(Ai.SCode) & "'"
         Wh = "AddrNo = " & Format(Ai.AddrNo)
     End Sub
 
     Public Sub ResponseInfoWhere(ByVal Ri As ResponseInfo_STR, ByRef Wh As String)
-        Wh = "DataNo = " & Format(Ri.DataNo) & " AND UID = '" & Ri.UID & "'"
+        Wh = "DataNo = " & Format(Ri.DataNo) & " AND UID = '" & EscQ(Ri.UID) & "'"
     End Sub
 
     Public Sub ResponseInfoWhereSV(ByVal Ri As ResponseInfo_STR, ByRef Wh As String, ByRef Sv As String)
         Wh = "ResponseNo =  " & Format(Ri.ResponseNo)
-        Sv = "UID = '" & Ri.UID & "', Name = '" & Ri.Name & "'"
+        Sv = "UID = '" & EscQ(Ri.UID) & "', Name = '" & EscQ(Ri.Name) & "'"
     End Sub
 
     'ログの整理
