@@ -170,6 +170,7 @@ Module DBFunction
         Dim src As String = DataArea.DBPath & "\" & DBName & "." & DataArea.Ext
         Dim dest As String = DataArea.DBPath & "\New" & DBName & "." & DataArea.Ext
         Try
+            cn.Close()
             System.IO.File.Delete(dest)
             JetEng.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='<DB_PASSWORD>';Data Source=" & src, _
                                    "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password='<DB_PASSWORD>';Data Source=" & dest)
@@ -177,6 +178,7 @@ Module DBFunction
             System.IO.File.Delete(dest)
         Catch
         End Try
+        cn.Open()
         Return RecordInsert(cn, cmd2, dr2, DBName, TableName, Fields, Values, Code)
     End Function
 
