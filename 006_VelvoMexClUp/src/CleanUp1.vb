@@ -599,8 +599,8 @@ Module CleanUp1
                     ' Child folders are kept here only when the fifteenth character of the name
                     ' under the base folder is an underscore, with a numeric run before it. Names
                     ' made only of digits do not match and are left for the final check below.
-                    If IsNumeric(Mid(SFilePath, l, l + 13)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
-                        If System.IO.File.Exists(SFilePath) = True Then
+                    If IsNumeric(Mid(SFilePath, l, 14)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
+                        If System.IO.Directory.Exists(SFilePath) = True Then
                             Try
                                 ' A failed delete is ignored so that one locked folder does not
                                 ' stop the sweep.
@@ -621,8 +621,8 @@ Module CleanUp1
             l = (DBPath & "\RAttachSave").Length + 2
             For Each SFilePath As String In SelectFolders
                 If SFilePath.Length > l + 14 Then
-                    If IsNumeric(Mid(SFilePath, l, l + 13)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
-                        If System.IO.File.Exists(SFilePath) = True Then
+                    If IsNumeric(Mid(SFilePath, l, 14)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
+                        If System.IO.Directory.Exists(SFilePath) = True Then
                             Try
                                 Call DeleteDirectory(SFilePath)
                             Catch ex As Exception
@@ -641,8 +641,8 @@ Module CleanUp1
             l = (DBPath & "\ResAttachFile").Length + 2
             For Each SFilePath As String In SelectFolders
                 If SFilePath.Length > l + 14 Then
-                    If IsNumeric(Mid(SFilePath, l, l + 13)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
-                        If System.IO.File.Exists(SFilePath) = True Then
+                    If IsNumeric(Mid(SFilePath, l, 14)) = True AndAlso Mid(SFilePath, l + 14, 1) = "_" Then
+                        If System.IO.Directory.Exists(SFilePath) = True Then
                             Try
                                 Call DeleteDirectory(SFilePath)
                             Catch ex As Exception
@@ -745,6 +745,8 @@ Module CleanUp1
         ' DirectoryInfo.Delete with True removes the whole tree. It throws when a file in the tree
         ' is read-only, so attributes are cleared first.
         Dim dirInfo As New System.IO.DirectoryInfo(dir)
+        ' A folder that is already gone leaves nothing to delete.
+        If Not dirInfo.Exists Then Exit Sub
         Call RemoveReadonlyAttribute(dirInfo)
         dirInfo.Delete(True)
     End Sub
