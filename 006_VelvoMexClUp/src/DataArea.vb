@@ -235,7 +235,7 @@ Module LogFunc
         If Term = False Then
             ' Whole days from Ft through Tt: from midnight of Ft up to, not including, midnight
             ' after Tt, so equal dates cover that one day. Term True drops the date filter.
-            WhereStr = WhereStr & "LogDate >= #" & Format(Ft.Date) & "# AND LogDate < #" & Format(DateAdd(DateInterval.Day, 1, Tt.Date)) & "#"
+            WhereStr = WhereStr & "LogDate >= #" & Ft.Date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "# AND LogDate < #" & DateAdd(DateInterval.Day, 1, Tt.Date).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "#"
         End If
         ' Kind 0 adds no user filter, 1 keeps only LID's rows, any other value only UID '000000'.
         ' With Term True and Kind 0, WhereStr stays empty.
@@ -294,7 +294,7 @@ Module LogFunc
 
         WhereStr = ""
         If Term = False Then
-            WhereStr = WhereStr & "LogDate >= #" & Format(Ft.Date) & "# AND LogDate < #" & Format(DateAdd(DateInterval.Day, 1, Tt.Date)) & "#"
+            WhereStr = WhereStr & "LogDate >= #" & Ft.Date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "# AND LogDate < #" & DateAdd(DateInterval.Day, 1, Tt.Date).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "#"
         End If
         If Kind = 0 Then
         ElseIf Kind = 1 Then
