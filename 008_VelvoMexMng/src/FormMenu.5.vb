@@ -148,9 +148,7 @@ Partial Public Class FormMenu
 						Exit Do
 					End If
 					.DOB = -1
-					If columns(6).Length = 8 And IsNumeric(columns(6)) Then
-						.DOB = Integer.Parse(columns(6))
-					ElseIf columns(6).Length <> 0 Then
+					If columns(6).Length <> 0 AndAlso Not (columns(6).Length = 8 AndAlso Integer.TryParse(columns(6), .DOB)) Then
 						sMsg = Msg107 & Msg110
 						Exit Do
 					End If
