@@ -622,6 +622,8 @@ Public Class FormExpireRecover
             CharCnt = 0
 
         End If
+        sf.Dispose()
+        UnitFont.Dispose()
 
 
     End Sub

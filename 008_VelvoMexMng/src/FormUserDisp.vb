@@ -472,6 +472,8 @@ Public Class FormUserDisp
             '次のページがある
             e.HasMorePages = True
         End If
+        sf.Dispose()
+        printFont.Dispose()
     End Sub
 
 End Class

@@ -399,6 +399,8 @@ Module VelvoMexMng
         Pos += nCharCnt
         e.HasMorePages = Pos < PrintData.Length
         If Not e.HasMorePages Then Pos = 0
+        sfmt.Dispose()
+        fnt.Dispose()
     End Sub
 
     '*******************************************************************************
