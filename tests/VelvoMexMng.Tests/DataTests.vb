@@ -264,12 +264,23 @@ Public Class DataTests
             Users()
             Dim old = Notice("old", Today.AddDays(-200), Today.AddDays(-190))
             Dim cur = Notice("current", Today.AddDays(-3), Today.AddDays(5))
+            ' Two closed users: u01 still sends "current" and stays; u03, read after it, has nothing left and goes.
+            Dim f = "", v = ""
+            UserWkClear(UserInfo)
+            UserInfo.UID = "u03"
+            UserInfo.CloseMark = True
+            SQLCreate.UserInfoFields(f)
+            SQLCreate.UserinfoValues(v)
+            Assert.True(DBOpen(cn2, "VelvoMex2", "t1") And RecordInsert(cn2, cmd2, dr2, "VelvoMex2", "UserInfo", f, v, "t2"))
+            Assert.True(RecordUpdate(cn2, cmd2, dr2, "VelvoMex2", "UserInfo", "UID = 'u01'", "CloseMark = TRUE", "", "t3") And DBClose(cn2, "t4"))
             Using a As New MsgBoxAnswer("Yes", "OK")
                 Data(m.Form).ButtonDBCleanUp.PerformClick()
                 Assert.Equal({Msg40, Msg39}, a.Shown)
             End Using
             Assert.Equal(0, Left(old))
             Assert.Equal(9, Left(cur))
+            Assert.Equal(0, Rows("VelvoMex2", "UserInfo", "UID = 'u03'"))
+            Assert.Equal(1, Rows("VelvoMex2", "UserInfo", "UID = 'u01'"))
             Assert.Equal(1, Logs("5100"))
             Assert.Equal(1, Logs("1300"))
         End Using

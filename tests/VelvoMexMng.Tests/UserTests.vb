@@ -102,6 +102,11 @@ Public Class UserTests
             Assert.Equal(4, Rows("VelvoMex2", "UserInfo"))
             Assert.Equal(1, Logs("1090"))
             Assert.Equal(1, Logs("1100"))
+            ' A name with an apostrophe is stored as written.
+            Using a As New MsgBoxAnswer(Pick(Csv("quote.csv", "b2,pw,O'Brien,,,X000,,,,,,,,,,,,,")), "OK")
+                Tab(m).ButtonUserCSVAppend.PerformClick()
+            End Using
+            Assert.Equal("O'Brien", StoredUser("b2").Name)
         End Using
     End Sub
 
@@ -285,6 +290,15 @@ Public Class UserTests
             Assert.True(RecordInsert(cn2, cmd2, dr2, "VelvoMex4", "ResponseInfo", "DataNo, UID, Name, ResponseDate, ResponseMessage, " &
                 "ResponseAttachCount, MailRequest_Reserve, ConfirmFlag_Reserve", $"{no}, 'u01', 'Name u01', '{Format(Now)}', 'ok', 0, FALSE, FALSE", "t22"))
             Assert.True(DBClose(cn2, "t23"))
+            ' The same reader on both sides is refused: each pass would rewrite the same notice again.
+            Using a As New MsgBoxAnswer(Work(Of FormReaderChange)(Sub(f)
+                                                                      f.txtExReader.Text = "u01"
+                                                                      f.txtNewReader.Text = "u01"
+                                                                      Post(f.ButtonChenge)
+                                                                  End Sub), "OK", "戻る")
+                Tab(m, "TabData").ButtonReaderChange.PerformClick()
+                Assert.Equal(Msg103, a.Shown(1))
+            End Using
             Using a As New MsgBoxAnswer(Work(Of FormReaderChange)(Sub(f)
                                                                       f.txtExReader.Text = "u01"
                                                                       f.txtNewReader.Text = "u02"

@@ -251,6 +251,24 @@ Public Class SendTests
         Assert.Equal(2, CInt(W.Sql("VelvoMex8", "SELECT COUNT(*) FROM MailQueue WHERE DataNo = " & no & " AND Kind = '伝達情報取り消し'")))
     End Sub
 
+    ' Apostrophes in the subject and message: the notice is stored, logged, queued for mail and deleted as written.
+    <Fact>
+    Sub ApostrophesAreSentAndDeleted()
+        Dim c = W.Client()
+        Dim page = Choose(c, Compose(c), {"User-u1"}, "txtSubject", "Tom's notice", "RBMailNotice", "0")
+        Threading.Thread.Sleep(1000)
+        page = Post(c, page, "ButtonSend", "txtMessage", "It's here")
+        Assert.Contains("Msg3030", page.Html)
+        Dim no = DataNo("Tom''s notice")
+        Assert.Equal("It's here", W.Sql("VelvoMex3", "SELECT Message FROM DataInfo WHERE DataNo = " & no))
+        Assert.Equal(1, CInt(W.Sql("VelvoMex8", "SELECT COUNT(*) FROM MailQueue WHERE Subject = 'Tom''s notice'")))
+        Assert.Equal(no.ToString(), W.Sql("VelvoMex5", "SELECT LogData1 FROM LogFile WHERE LogCode = '3001' AND LogData2 = 'Tom''s notice'"))
+        page = Post(c, Post(c, page, "ButtonOK"), "ButtonReturn")
+        page = Post(c, Post(c, page, "", GridButton(page, "s notice", "削除")), "ButtonDelete")
+        Assert.Equal("/VelvoMexSendList.aspx", page.Url)
+        Assert.Equal(1, CInt(W.Sql("VelvoMex3", "SELECT COUNT(*) FROM DataInfo WHERE DelMark = TRUE AND DataNo = " & no)))
+    End Sub
+
     <Fact>
     Sub Refusals()
         Dim c = W.Client()
