@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports VelvoMexClUp.Tests.DataArea
 
-' Job U1: VelvoMexClUp.exe runs as its own process (it is resident and ends by End) on databases made as 007 makes
+' VelvoMexClUp.exe runs as its own process (it is resident and ends by End) on databases made as 007 makes
 ' them, with ControlInfo's timer set to this hour; the results are read back from the databases and folders.
 Public Class CleanUpTests
 

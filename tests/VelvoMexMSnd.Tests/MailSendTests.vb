@@ -5,7 +5,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Job S1 of VelvoMexMSnd. The program loops forever (and Ends on a DB failure), so it runs as its own
+' VelvoMexMSnd sends the queued mail. The program loops forever (and Ends on a DB failure), so it runs as its own
 ' process on databases made as 007 makes them, and sends to the local SMTP server (009's smtp.sh);
 ' it is stopped once its pass has done what the test waits for.
 Public Class MailSendTests

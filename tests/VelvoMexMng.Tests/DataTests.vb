@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-' Issue 10, jobs M5/M6: FormMenu's data tab after log-in, on databases 007 made and notices stored as the web part
+' FormMenu's data tab after log-in, on databases 007 made and notices stored as the web part
 ' stores them. The jobs that end the program (End) or start VelvoMexOR.exe from its folder run in a process of their
 ' own (Child below), and are checked from the databases and files they leave.
 Public Class DataTests

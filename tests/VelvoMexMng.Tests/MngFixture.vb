@@ -1,4 +1,4 @@
-' Shared by the 008 tests (one file per issue beside it). The program's modules and forms are reached through
+' Shared by the 008 tests (one file per part of the menu beside it). The program's modules and forms are reached through
 ' InternalsVisibleTo; this namespace lies inside VelvoMexMng, so DataArea, DBFunction, VelvoMexMng etc. are in scope.
 '   NewDb()          : databases made as 007 makes them (TestDb), and the settings Sub Main reads.
 '   Using m As New Menu : the start as Sub Main runs it (StartCheck), the admin logged in through FormLogin, then

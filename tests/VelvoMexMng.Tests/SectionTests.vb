@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
-' Issue 8, jobs M2/M3: FormMenu's section tab after log-in, on databases 007 made. Each job is clicked as a user
+' FormMenu's section tab after log-in, on databases 007 made. Each job is clicked as a user
 ' clicks it; the dialogs it opens are worked by MsgBoxAnswer answers (Work: an action on the dialog; Post: a click
 ' that lets the boxes it opens be answered in turn).
 Public Class SectionTests

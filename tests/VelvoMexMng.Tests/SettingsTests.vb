@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
-' Issue 11, jobs M7/M8/M9: FormMenu's control tab, log tab and menus after log-in, on databases 007 made. Each job is
+' FormMenu's control tab, log tab and menus after log-in, on databases 007 made. Each job is
 ' clicked as a user clicks it; the dialogs it opens are worked by MsgBoxAnswer answers.
 Public Class SettingsTests
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-' Issue 7, job M1: the start (Sub Main's checks), the log-in on FormLogin and FormMenu, on databases 007 made.
+' The start (Sub Main's checks), the log-in on FormLogin and FormMenu, on databases 007 made.
 Public Class StartTests
 
     <Fact>

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Xunit
 
-' Issue 9: FormMenu's user tab (and the reader change) after log-in, on databases 007 made (independent sections 0000
+' FormMenu's user tab (and the reader change) after log-in, on databases 007 made (independent sections 0000
 ' and X000, the admin 000000). Each job is clicked as a user clicks it; the dialogs it opens are worked in turn by
 ' MsgBoxAnswer answers (Work: an action on the dialog; Post: a click that lets the boxes it opens be answered).
 Public Class UserTests
