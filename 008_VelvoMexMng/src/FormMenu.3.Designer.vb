@@ -1,4 +1,0 @@
-Partial Class FormMenu
-    Inherits System.Windows.Forms.Form
-
-End Class
