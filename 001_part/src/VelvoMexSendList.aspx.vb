@@ -10,7 +10,7 @@ Partial Public Class VelvoMexSendList
     Dim dr As DataRow                           ' DataRowオブジェクト
 
     Protected Sub ButtonLogout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonLogout.Click
-        Dim MainLPow As String = ""
+        Dim ErrorCode As String = ""
         Dim UID, DBKey1 As String
         Dim DBKey2 As Date
 
@@ -19,7 +19,7 @@ Partial Public Class VelvoMexSendList
             '操作ログ出力（ログアウト情報）
             .ControlInfo = CType(Session("ControlInfo"), MP.ControlInfo_STR)
             ' The logout log entry is written only when the control setting asks for it. A
-            ' non-empty MainLPow afterwards means the write failed.
+            ' non-empty ErrorCode afterwards means the write failed.
             If .ControlInfo.LogLoginout Then
                 Master.LogWkClear(.LogFile)
                 .LogFile.LogDate = Now
@@ -28,10 +28,10 @@ Partial Public Class VelvoMexSendList
                 .LogFile.Name = .UserInfo.Name
                 .LogFile.LogData1 = .UserInfo.SCode
 
-                MainLPow = ""
-                Master.LogSelectWrite(.cn2, .cmd2, .dr2, .ControlInfo, 1, .LogFile, MainLPow)
-                If MainLPow <> "" Then
-                    Select Case MainLPow
+                ErrorCode = ""
+                Master.LogSelectWrite(.cn2, .cmd2, .dr2, .ControlInfo, 1, .LogFile, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "2020"
                             Session("EMsg") = CStr(Session("Msg2020")) & "(" & "3007" & ")"
                         Case "2021"
@@ -47,12 +47,12 @@ Partial Public Class VelvoMexSendList
             .UserInfo = CType(Session("UserInfo"), MP.UserInfo_STR)
             UID = .UserInfo.UID
             DBKey2 = CDate(Session("DBKey2"))
-            .Logout(.cn3, .cmd3, .dr3, UID, DBKey2, MainLPow)
+            .Logout(.cn3, .cmd3, .dr3, UID, DBKey2, ErrorCode)
 
-            ' MainLPow is reused here, so it is still empty when the logging branch was skipped or
+            ' ErrorCode is reused here, so it is still empty when the logging branch was skipped or
             ' succeeded.
-            If MainLPow <> "" Then
-                Select Case MainLPow
+            If ErrorCode <> "" Then
+                Select Case ErrorCode
                     Case "2014"
                         Session("EMsg") = CStr(Session("Msg2014")) & "(" & "3004" & ")"
                     Case "2019"
@@ -166,7 +166,7 @@ Partial Public Class VelvoMexSendList
         Dim DOkSW As Boolean
         Dim DBKey1 As String
         Dim DBKey2 As Date
-        Dim ErrLPow As String
+        Dim ErrorCode As String
 
         DBKey1 = CStr(Session("DBKey1"))
         DBKey2 = CDate(Session("DBKey2"))
@@ -190,11 +190,11 @@ Partial Public Class VelvoMexSendList
 
                 '物理削除ではなく、削除マークを付ける
                 .DataInfoTBL(i).DelMark = True
-                ErrLPow = ""
-                .DataInfoUpdate(.cn3, .cmd3, .dr3, .DataInfoTBL(i).DataNo, .DataInfoTBL(i), ErrLPow)
+                ErrorCode = ""
+                .DataInfoUpdate(.cn3, .cmd3, .dr3, .DataInfoTBL(i).DataNo, .DataInfoTBL(i), ErrorCode)
 
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3001"
                             Session("EMsg") = CStr(Session("Msg3001")) & "(" & "3016" & ")"
                         Case "3002"
@@ -204,7 +204,7 @@ Partial Public Class VelvoMexSendList
                         Case "3004"
                             Session("EMsg") = CStr(Session("Msg3004")) & "(" & "3016" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     ' Response.Redirect(url) ends the response here, so nothing after it in this
                     ' handler runs. If the code matches no Case above, Session("EMsg") keeps its
                     ' earlier value and the redirect still happens.
@@ -224,9 +224,9 @@ Partial Public Class VelvoMexSendList
                 If .ControlInfo.MailNotice And .DataInfoTBL(i).MailNotice Then
                     '宛先情報取得
                     AddresseeCnt = 0
-                    .AddresseeInfoGetByDataNo(.cn3, .cmd3, .dr3, .DataInfoTBL(i).DataNo, AddresseeCnt, ErrLPow)
-                    If ErrLPow <> "" Then
-                        Select Case ErrLPow
+                    .AddresseeInfoGetByDataNo(.cn3, .cmd3, .dr3, .DataInfoTBL(i).DataNo, AddresseeCnt, ErrorCode)
+                    If ErrorCode <> "" Then
+                        Select Case ErrorCode
                             Case "3005"
                                 Session("EMsg") = CStr(Session("Msg3005")) & "(" & "4107" & ")"
                             Case "3006"
@@ -236,16 +236,16 @@ Partial Public Class VelvoMexSendList
                             Case "3008"
                                 Session("EMsg") = CStr(Session("Msg3008")) & "(" & "4107" & ")"
                         End Select
-                        .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                        .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                         Response.Redirect("OtherError.aspx")
                     End If
                     If .AddresseeInfoCount > 0 Then
                         For j = 1 To .AddresseeInfoCount
                             '利用者情報取得
                             Dim UserInfoWk As New MP.UserInfo_STR
-                            .SelfUserInfoGet(.cn3, .cmd3, .dr3, .AddresseeInfoTBL(j).UID, UserInfoWk, ErrLPow)
-                            If ErrLPow <> "" Then
-                                Select Case ErrLPow
+                            .SelfUserInfoGet(.cn3, .cmd3, .dr3, .AddresseeInfoTBL(j).UID, UserInfoWk, ErrorCode)
+                            If ErrorCode <> "" Then
+                                Select Case ErrorCode
                                     Case "2010"
                                         Session("EMsg") = CStr(Session("Msg2010")) & "(" & "4107" & ")"
                                     Case "2011"
@@ -255,7 +255,7 @@ Partial Public Class VelvoMexSendList
                                     Case "2013"
                                         Session("EMsg") = CStr(Session("Msg2013")) & "(" & "4107" & ")"
                                 End Select
-                                .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                                .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                                 Response.Redirect("OtherError.aspx")
                             End If
                             ' Mail is queued only when the lookup reported a positive
@@ -271,7 +271,7 @@ Partial Public Class VelvoMexSendList
                                 If Not .DBOpen(.cn6, "VelvoMex8") Then
                                     .DBClose(.cn6)
                                     Session("EMsg") = CStr(Session("Msg3056")) & "(" & "4107" & ")"
-                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                                     Response.Redirect("OtherError.aspx")
                                 End If
 
@@ -294,13 +294,13 @@ Partial Public Class VelvoMexSendList
                                 If Not .RecordInsert(.cn6, .cmd6, .dr6, "VelvoMex8", "MailQueue", Fields, Fvalues) Then
                                     .DBClose(.cn6)
                                     Session("EMsg") = CStr(Session("Msg3057")) & "(" & "4107" & ")"
-                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                                     Response.Redirect("OtherError.aspx")
                                 End If
 
                                 If Not .DBClose(.cn6) Then
                                     Session("EMsg") = CStr(Session("Msg3058")) & "(" & "4107" & ")"
-                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                                     Response.Redirect("OtherError.aspx")
                                 End If
                             End If
@@ -372,7 +372,7 @@ Partial Public Class VelvoMexSendList
 
     Private Sub DataInfoGet()
         Dim RecCnt As Integer
-        Dim ErrLPow As String
+        Dim ErrorCode As String
         Dim DBKey1 As String
         Dim DBKey2 As Date
 
@@ -387,10 +387,10 @@ Partial Public Class VelvoMexSendList
 
                 'データ情報取得（送信一覧用）
                 RecCnt = 0
-                ErrLPow = ""
-                .SendDataInfoTBLAllGet(.cn3, .cmd3, .dr3, 0, .UserInfo.UID, RecCnt, ErrLPow)
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                ErrorCode = ""
+                .SendDataInfoTBLAllGet(.cn3, .cmd3, .dr3, 0, .UserInfo.UID, RecCnt, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3001"
                             Session("EMsg") = CStr(Session("Msg3001")) & "(" & "3011" & ")"
                         Case "3002"
@@ -400,7 +400,7 @@ Partial Public Class VelvoMexSendList
                         Case "3004"
                             Session("EMsg") = CStr(Session("Msg3004")) & "(" & "3011" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
 
@@ -552,7 +552,7 @@ Partial Public Class VelvoMexSendList
         Dim j As Integer = Convert.ToInt32(e.CommandArgument)
         Dim GVRow As GridViewRow = GV.Rows(j)
         Dim DataNoWk, RecCnt, AddresseeCount, SectionCount, IndSectCount, k As Integer
-        Dim ErrLPow As String
+        Dim ErrorCode As String
         Dim DBKey1 As String
         Dim DBKey2 As Date
 
@@ -594,10 +594,10 @@ Partial Public Class VelvoMexSendList
 
                 '宛先情報取得
                 DataNoWk = .DataInfoTBL(i).DataNo
-                ErrLPow = ""
-                .AddresseeInfoGetByDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrLPow)
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                ErrorCode = ""
+                .AddresseeInfoGetByDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3005"
                             Session("EMsg") = CStr(Session("Msg3005")) & "(" & "3014" & ")"
                         Case "3006"
@@ -607,7 +607,7 @@ Partial Public Class VelvoMexSendList
                         Case "3008"
                             Session("EMsg") = CStr(Session("Msg3008")) & "(" & "3014" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
                 ' A notice with no addressees shows the message panel and stays on this page
@@ -625,9 +625,9 @@ Partial Public Class VelvoMexSendList
                 ReDim .AddresseeName(.AddresseeInfoCount)
                 For j = 1 To .AddresseeInfoCount
                     '利用者情報取得
-                    .SelfUserInfoGet(.cn3, .cmd3, .dr3, .AddresseeInfoTBL(j).UID, .UserInfoPickup, ErrLPow)
-                    If ErrLPow <> "" Then
-                        Select Case ErrLPow
+                    .SelfUserInfoGet(.cn3, .cmd3, .dr3, .AddresseeInfoTBL(j).UID, .UserInfoPickup, ErrorCode)
+                    If ErrorCode <> "" Then
+                        Select Case ErrorCode
                             Case "2010"
                                 Session("EMsg") = CStr(Session("Msg3026")) & "(" & "3020" & ")"
                             Case "2011"
@@ -637,7 +637,7 @@ Partial Public Class VelvoMexSendList
                             Case "2013"
                                 Session("EMsg") = CStr(Session("Msg3029")) & "(" & "3020" & ")"
                         End Select
-                        .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                        .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                         Response.Redirect("OtherError.aspx")
                     End If
                     .AddresseeName(j) = .UserInfoPickup.Name
@@ -646,12 +646,12 @@ Partial Public Class VelvoMexSendList
                 Session("AddresseeName") = .AddresseeName
 
                 '部署情報の全体部署を取得（宛先人所属判定用）
-                If Not .SectGetToTable(.cn3, .cmd3, .dr3, SectionCount, .WkSectionInfoTBL, ErrLPow) _
-                        AndAlso ErrLPow <> "" Then
+                If Not .SectGetToTable(.cn3, .cmd3, .dr3, SectionCount, .WkSectionInfoTBL, ErrorCode) _
+                        AndAlso ErrorCode <> "" Then
                     ' This branch is reached only when the call returned False together with a
                     ' code. A False result with an empty code continues with SectionCount as
                     ' returned.
-                    Select Case ErrLPow
+                    Select Case ErrorCode
                         Case "3038"
                             Session("EMsg") = CStr(Session("Msg3038")) & "(" & "3036" & ")"
                         Case "3039"
@@ -661,13 +661,13 @@ Partial Public Class VelvoMexSendList
                         Case "3041"
                             Session("EMsg") = CStr(Session("Msg3041")) & "(" & "3036" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
                 '部署情報の個別部署を取得（宛先人所属判定用）
-                If Not .IndSectGetToTable(.cn3, .cmd3, .dr3, IndSectCount, .WkIndSectionInfoTBL, ErrLPow) _
-                        AndAlso ErrLPow <> "" Then
-                    Select Case ErrLPow
+                If Not .IndSectGetToTable(.cn3, .cmd3, .dr3, IndSectCount, .WkIndSectionInfoTBL, ErrorCode) _
+                        AndAlso ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3038"
                             Session("EMsg") = CStr(Session("Msg2028")) & "(" & "3037" & ")"
                         Case "3039"
@@ -677,7 +677,7 @@ Partial Public Class VelvoMexSendList
                         Case "3041"
                             Session("EMsg") = CStr(Session("Msg2031")) & "(" & "3037" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
 
@@ -714,9 +714,9 @@ Partial Public Class VelvoMexSendList
                 Session("SectionName") = .SectionName
 
                 '（送信）添付資料情報を取得 	
-                .SAttachFileGetbyDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrLPow)
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                .SAttachFileGetbyDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3014"
                             Session("EMsg") = CStr(Session("Msg3014")) & "(" & "3017" & ")"
                         Case "3015"
@@ -726,7 +726,7 @@ Partial Public Class VelvoMexSendList
                         Case "3017"
                             Session("EMsg") = CStr(Session("Msg3017")) & "(" & "3017" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
                 If .SAttachFileCount > 0 Then
@@ -740,9 +740,9 @@ Partial Public Class VelvoMexSendList
                 End If
 
                 '　応答添付資料情報を取得 	
-                .RAttachFileGetbyDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrLPow)
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                .RAttachFileGetbyDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3018"
                             Session("EMsg") = CStr(Session("Msg3018")) & "(" & "3018" & ")"
                         Case "3019"
@@ -752,7 +752,7 @@ Partial Public Class VelvoMexSendList
                         Case "3021"
                             Session("EMsg") = CStr(Session("Msg3021")) & "(" & "3018" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
                 If .RAttachFileCount > 0 Then
@@ -766,9 +766,9 @@ Partial Public Class VelvoMexSendList
                 End If
 
                 '応答情報を取得
-                .ResponseInfoGetByDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrLPow)
-                If ErrLPow <> "" Then
-                    Select Case ErrLPow
+                .ResponseInfoGetByDataNo(.cn3, .cmd3, .dr3, DataNoWk, RecCnt, ErrorCode)
+                If ErrorCode <> "" Then
+                    Select Case ErrorCode
                         Case "3009"
                             Session("EMsg") = CStr(Session("Msg3009")) & "(" & "3015" & ")"
                         Case "3010"
@@ -778,7 +778,7 @@ Partial Public Class VelvoMexSendList
                         Case "3012"
                             Session("EMsg") = CStr(Session("Msg3012")) & "(" & "3015" & ")"
                     End Select
-                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                    .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                     Response.Redirect("OtherError.aspx")
                 End If
                 If .ResponseInfoCount > 0 Then
@@ -795,9 +795,9 @@ Partial Public Class VelvoMexSendList
                 .ResponseAttachFileCount = 0
                 If .ResponseInfoCount > 0 Then
                     For j = 1 To .ResponseInfoCount
-                        .ResponseAttachFileGetbyResponseNo(.cn3, .cmd3, .dr3, .ResponseInfoTBL(j).ResponseNo, RecCnt, ErrLPow)
-                        If ErrLPow <> "" Then
-                            Select Case ErrLPow
+                        .ResponseAttachFileGetbyResponseNo(.cn3, .cmd3, .dr3, .ResponseInfoTBL(j).ResponseNo, RecCnt, ErrorCode)
+                        If ErrorCode <> "" Then
+                            Select Case ErrorCode
                                 Case "3022"
                                     Session("EMsg") = CStr(Session("Msg3022")) & "(" & "3019" & ")"
                                 Case "3023"
@@ -807,7 +807,7 @@ Partial Public Class VelvoMexSendList
                                 Case "3025"
                                     Session("EMsg") = CStr(Session("Msg3025")) & "(" & "3019" & ")"
                             End Select
-                            .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrLPow)
+                            .Logout(.cn4, .cmd4, .dr4, DBKey1, DBKey2, ErrorCode)
                             Response.Redirect("OtherError.aspx")
                         End If
                         ' Attachments of all responses are appended into one table. Two files from
