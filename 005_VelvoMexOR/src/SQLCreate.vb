@@ -456,32 +456,32 @@ Module SQLCreate
     Public Sub SectionInfoCSVValues(ByVal CSVData As SectionCSVFmt, ByRef ValuesS As String, ByRef ValuesA As String)
         ValuesS = ""
         If CSVData.ECode <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.ECode) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.ECode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.Name <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.Name) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.Name) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.NRightFName <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.NRightFName) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.NRightFName) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.NRightColCode <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.NRightColCode) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.NRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.IRightFName <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.IRightFName) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.IRightFName) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
         If CSVData.IRightColCode <> "" Then
-            ValuesS = ValuesS & "'" & EscQ(CSVData.IRightColCode) & "', "
+            ValuesS = ValuesS & "'" & SqlText(CSVData.IRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NULL, "
         End If
@@ -490,12 +490,12 @@ Module SQLCreate
         ValuesS = ValuesS & "NULL"
 
         If CSVData.SCode <> "" Then
-            ValuesA = ValuesA & "'" & EscQ(CSVData.SCode) & "', "
+            ValuesA = ValuesA & "'" & SqlText(CSVData.SCode) & "', "
         Else
             ValuesA = ValuesA & "NULL, "
         End If
         If CSVData.ECode <> "" Then
-            ValuesA = ValuesA & "'" & EscQ(CSVData.ECode) & "'"
+            ValuesA = ValuesA & "'" & SqlText(CSVData.ECode) & "'"
         Else
             ValuesA = ValuesA & "NULL"
         End If
@@ -576,32 +576,32 @@ Module SQLCreate
         ValuesS = ""
         ValuesA = ""
         If SInfo.SCode <> "" Then
-            ValuesS = ValuesS & "Scode = '" & EscQ(SInfo.SCode) & "', "
+            ValuesS = ValuesS & "Scode = '" & SqlText(SInfo.SCode) & "', "
         Else
             ValuesS = ValuesS & "Scode = NULL, "
         End If
         If SInfo.Name <> "" Then
-            ValuesS = ValuesS & "Name = '" & EscQ(SInfo.Name) & "', "
+            ValuesS = ValuesS & "Name = '" & SqlText(SInfo.Name) & "', "
         Else
             ValuesS = ValuesS & "Name = NULL, "
         End If
         If SInfo.NRightFName <> "" Then
-            ValuesS = ValuesS & "NRightFName = '" & EscQ(SInfo.NRightFName) & "', "
+            ValuesS = ValuesS & "NRightFName = '" & SqlText(SInfo.NRightFName) & "', "
         Else
             ValuesS = ValuesS & "NRightFName = NULL, "
         End If
         If SInfo.NRightColCode <> "" Then
-            ValuesS = ValuesS & "NRightColCode = '" & EscQ(SInfo.NRightColCode) & "', "
+            ValuesS = ValuesS & "NRightColCode = '" & SqlText(SInfo.NRightColCode) & "', "
         Else
             ValuesS = ValuesS & "NRightColCode = NULL, "
         End If
         If SInfo.IRightFName <> "" Then
-            ValuesS = ValuesS & "IRightFName = '" & EscQ(SInfo.IRightFName) & "', "
+            ValuesS = ValuesS & "IRightFName = '" & SqlText(SInfo.IRightFName) & "', "
         Else
             ValuesS = ValuesS & "IRightFName = NULL, "
         End If
         If SInfo.IRightColCode <> "" Then
-            ValuesS = ValuesS & "IRightColCode = '" & EscQ(SInfo.IRightColCode) & "', "
+            ValuesS = ValuesS & "IRightColCode = '" & SqlText(SInfo.IRightColCode) & "', "
         Else
             ValuesS = ValuesS & "IRightColCode = NULL, "
         End If
@@ -612,18 +612,18 @@ Module SQLCreate
             ValuesS = ValuesS & "Reserve2 = FALSE, "
         End If
         If SInfo.Reserve3 <> "" Then
-            ValuesS = ValuesS & "Reserve3 = '" & EscQ(SInfo.Reserve3) & "'"
+            ValuesS = ValuesS & "Reserve3 = '" & SqlText(SInfo.Reserve3) & "'"
         Else
             ValuesS = ValuesS & "Reserve3 = NULL"
         End If
 
         If AInfo.SCode <> "" Then
-            ValuesA = ValuesA & "SCode = '" & EscQ(AInfo.SCode) & "', "
+            ValuesA = ValuesA & "SCode = '" & SqlText(AInfo.SCode) & "', "
         Else
             ValuesA = ValuesA & "SCode = NULL, "
         End If
         If AInfo.ECode <> "" Then
-            ValuesA = ValuesA & "ECode = '" & EscQ(AInfo.ECode) & "'"
+            ValuesA = ValuesA & "ECode = '" & SqlText(AInfo.ECode) & "'"
         Else
             ValuesA = ValuesA & "ECode = NULL"
         End If
@@ -682,23 +682,23 @@ Module SQLCreate
         Values = ""
         Values = Values & "'" & Format(UCSV.EntryDate) & "', "
         If UCSV.UID <> "" Then
-            Values = Values & "'" & EscQ(UCSV.UID) & "', "
+            Values = Values & "'" & SqlText(UCSV.UID) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.PWD <> "" Then
-            Values = Values & "'" & EscQ(UCSV.PWD) & "', "
+            Values = Values & "'" & SqlText(UCSV.PWD) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.Name <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Name) & "', "
+            Values = Values & "'" & SqlText(UCSV.Name) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.Role <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Role) & "', "
+            Values = Values & "'" & SqlText(UCSV.Role) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -708,35 +708,35 @@ Module SQLCreate
             Values = Values & "FALSE, "
         End If
         If UCSV.SCode <> "" Then
-            Values = Values & "'" & EscQ(UCSV.SCode) & "', "
+            Values = Values & "'" & SqlText(UCSV.SCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
         Values = Values & "" & Format(UCSV.DOB) & ", "
 
         If UCSV.Addr <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Addr) & "', "
+            Values = Values & "'" & SqlText(UCSV.Addr) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.TelNo <> "" Then
-            Values = Values & "'" & EscQ(UCSV.TelNo) & "', "
+            Values = Values & "'" & SqlText(UCSV.TelNo) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.Free <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Free) & "', "
+            Values = Values & "'" & SqlText(UCSV.Free) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.DAddr <> "" Then
-            Values = Values & "'" & EscQ(UCSV.DAddr) & "', "
+            Values = Values & "'" & SqlText(UCSV.DAddr) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.RAddr <> "" Then
-            Values = Values & "'" & EscQ(UCSV.RAddr) & "', "
+            Values = Values & "'" & SqlText(UCSV.RAddr) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -749,29 +749,29 @@ Module SQLCreate
 
         Values = Values & "" & Format(UCSV.Question) & ", "
         If UCSV.Answer <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Answer) & "', "
+            Values = Values & "'" & SqlText(UCSV.Answer) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.NRightFName <> "" Then
-            Values = Values & "'" & EscQ(UCSV.NRightFName) & "', "
+            Values = Values & "'" & SqlText(UCSV.NRightFName) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.NRightColCode <> "" Then
-            Values = Values & "'" & EscQ(UCSV.NRightColCode) & "', "
+            Values = Values & "'" & SqlText(UCSV.NRightColCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
 
         If UCSV.IRightFName <> "" Then
-            Values = Values & "'" & EscQ(UCSV.IRightFName) & "', "
+            Values = Values & "'" & SqlText(UCSV.IRightFName) & "', "
         Else
             Values = Values & "NULL, "
         End If
         If UCSV.IRightColCode <> "" Then
-            Values = Values & "'" & EscQ(UCSV.IRightColCode) & "', "
+            Values = Values & "'" & SqlText(UCSV.IRightColCode) & "', "
         Else
             Values = Values & "NULL, "
         End If
@@ -783,7 +783,7 @@ Module SQLCreate
             Values = Values & "FALSE, "
         End If
         If UCSV.Reserve3 <> "" Then
-            Values = Values & "'" & EscQ(UCSV.Reserve3) & "'"
+            Values = Values & "'" & SqlText(UCSV.Reserve3) & "'"
         Else
             Values = Values & "NULL"
         End If
@@ -799,23 +799,23 @@ Module SQLCreate
         Values = ""
         Values = Values & "EntryDate = '" & Format(UI.EntryDate) & "', "
         If UI.UID <> "" Then
-            Values = Values & "UID = '" & EscQ(UI.UID) & "', "
+            Values = Values & "UID = '" & SqlText(UI.UID) & "', "
         Else
             Values = Values & "UID = NULL, "
         End If
         If UI.PWD <> "" Then
-            Values = Values & "PWD = '" & EscQ(UI.PWD) & "', "
+            Values = Values & "PWD = '" & SqlText(UI.PWD) & "', "
         Else
             Values = Values & "PWD = NULL, "
         End If
 
         If UI.Name <> "" Then
-            Values = Values & "Name = '" & EscQ(UI.Name) & "', "
+            Values = Values & "Name = '" & SqlText(UI.Name) & "', "
         Else
             Values = Values & "Name = NULL, "
         End If
         If UI.Role <> "" Then
-            Values = Values & "Role = '" & EscQ(UI.Role) & "', "
+            Values = Values & "Role = '" & SqlText(UI.Role) & "', "
         Else
             Values = Values & "Role = NULL, "
         End If
@@ -825,35 +825,35 @@ Module SQLCreate
             Values = Values & "Kind = FALSE, "
         End If
         If UI.SCode <> "" Then
-            Values = Values & "SCode = '" & EscQ(UI.SCode) & "', "
+            Values = Values & "SCode = '" & SqlText(UI.SCode) & "', "
         Else
             Values = Values & "SCode = NULL, "
         End If
         Values = Values & "DOB = " & Format(UI.DOB) & ", "
 
         If UI.Addr <> "" Then
-            Values = Values & "Addr = '" & EscQ(UI.Addr) & "', "
+            Values = Values & "Addr = '" & SqlText(UI.Addr) & "', "
         Else
             Values = Values & "Addr = NULL, "
         End If
         If UI.TelNo <> "" Then
-            Values = Values & "TelNo = '" & EscQ(UI.TelNo) & "', "
+            Values = Values & "TelNo = '" & SqlText(UI.TelNo) & "', "
         Else
             Values = Values & "TelNo = NULL, "
         End If
         If UI.Free <> "" Then
-            Values = Values & "Free = '" & EscQ(UI.Free) & "', "
+            Values = Values & "Free = '" & SqlText(UI.Free) & "', "
         Else
             Values = Values & "Free = NULL, "
         End If
         If UI.DAddr <> "" Then
-            Values = Values & "DAddr = '" & EscQ(UI.DAddr) & "', "
+            Values = Values & "DAddr = '" & SqlText(UI.DAddr) & "', "
         Else
             Values = Values & "DAddr = NULL, "
         End If
 
         If UI.RAddr <> "" Then
-            Values = Values & "RAddr = '" & EscQ(UI.RAddr) & "', "
+            Values = Values & "RAddr = '" & SqlText(UI.RAddr) & "', "
         Else
             Values = Values & "RAddr = NULL, "
         End If
@@ -866,29 +866,29 @@ Module SQLCreate
 
         Values = Values & "Question = " & Format(UI.Question) & ", "
         If UI.Answer <> "" Then
-            Values = Values & "Answer = '" & EscQ(UI.Answer) & "', "
+            Values = Values & "Answer = '" & SqlText(UI.Answer) & "', "
         Else
             Values = Values & "Answer = NULL, "
         End If
 
         If UI.NRightFName <> "" Then
-            Values = Values & "NRightFName = '" & EscQ(UI.NRightFName) & "', "
+            Values = Values & "NRightFName = '" & SqlText(UI.NRightFName) & "', "
         Else
             Values = Values & "NRightFName = NULL, "
         End If
         If UI.NRightColCode <> "" Then
-            Values = Values & "NRightColCode = '" & EscQ(UI.NRightColCode) & "', "
+            Values = Values & "NRightColCode = '" & SqlText(UI.NRightColCode) & "', "
         Else
             Values = Values & "NRightColCode = NULL, "
         End If
 
         If UI.IRightFName <> "" Then
-            Values = Values & "IRightFName = '" & EscQ(UI.IRightFName) & "', "
+            Values = Values & "IRightFName = '" & SqlText(UI.IRightFName) & "', "
         Else
             Values = Values & "IRightFName = NULL, "
         End If
         If UI.IRightColCode <> "" Then
-            Values = Values & "IRightColCode = '" & EscQ(UI.IRightColCode) & "', "
+            Values = Values & "IRightColCode = '" & SqlText(UI.IRightColCode) & "', "
         Else
             Values = Values & "IRightColCode = NULL, "
         End If
@@ -900,7 +900,7 @@ Module SQLCreate
             Values = Values & "Reserve2 = FALSE, "
         End If
         If UI.Reserve3 <> "" Then
-            Values = Values & "Reserve3 = '" & EscQ(UI.Reserve3) & "'"
+            Values = Values & "Reserve3 = '" & SqlText(UI.Reserve3) & "'"
         Else
             Values = Values & "Reserve3 = NULL"
         End If
@@ -909,7 +909,7 @@ Module SQLCreate
     Public Sub RecoverWhere(ByVal UIDF As Boolean, ByVal UID As String, ByVal TermF As Boolean, ByVal FT As Date, ByVal TT As Date, ByRef Where As String)
         Where = ""
         If UIDF = True Then
-            Where = Where & "UID = '" & EscQ(UID) & "'"
+            Where = Where & "UID = '" & SqlText(UID) & "'"
         End If
         If TermF = True Then
             If UIDF And TermF = True Then
@@ -931,7 +931,7 @@ Module SQLCreate
     Public Sub ExpireWhere(ByVal UIDF As Boolean, ByVal UID As String, ByVal TermF As Boolean, ByVal FT As Date, ByVal TT As Date, ByRef Where As String)
         Where = ""
         If UIDF = True Then
-            Where = Where & "UID = '" & EscQ(UID) & "'"
+            Where = Where & "UID = '" & SqlText(UID) & "'"
         End If
         If TermF = True Then
             If UIDF And TermF = True Then
@@ -952,7 +952,7 @@ Module SQLCreate
     End Sub
     '読了点検
     Public Sub ReaderChangeWhere1(ByVal Sw As Integer, ByVal UID As String, ByRef Wh As String)
-        Wh = "UID = '" & EscQ(UID) & "'"
+        Wh = "UID = '" & SqlText(UID) & "'"
         If Sw <> 2 Then
             Wh = Wh & " AND ReadMark = "
         End If
@@ -965,17 +965,17 @@ Module SQLCreate
     End Sub
     '読了点検の場所
     Public Sub ChangeSetvalues(ByVal Ai As AddresseeInfo_STR, ByRef Sv As String, ByRef Wh As String)
-        Sv = "UID = '" & EscQ(Ai.UID) & "', SCode = '" & EscQ(Ai.SCode) & "'"
+        Sv = "UID = '" & SqlText(Ai.UID) & "', SCode = '" & SqlText(Ai.SCode) & "'"
         Wh = "AddrNo = " & Format(Ai.AddrNo)
     End Sub
 
     Public Sub ResponseInfoWhere(ByVal Ri As ResponseInfo_STR, ByRef Wh As String)
-        Wh = "DataNo = " & Format(Ri.DataNo) & " AND UID = '" & EscQ(Ri.UID) & "'"
+        Wh = "DataNo = " & Format(Ri.DataNo) & " AND UID = '" & SqlText(Ri.UID) & "'"
     End Sub
 
     Public Sub ResponseInfoWhereSV(ByVal Ri As ResponseInfo_STR, ByRef Wh As String, ByRef Sv As String)
         Wh = "ResponseNo =  " & Format(Ri.ResponseNo)
-        Sv = "UID = '" & EscQ(Ri.UID) & "', Name = '" & EscQ(Ri.Name) & "'"
+        Sv = "UID = '" & SqlText(Ri.UID) & "', Name = '" & SqlText(Ri.Name) & "'"
     End Sub
 
     'ログの整理
@@ -1002,17 +1002,16 @@ Module SQLCreate
     Public Sub MailSendValues(ByVal MailRequest_Data As MailRequest_STR, ByRef ValuesS As String)
         ValuesS = ""
         ValuesS = ValuesS & "'" & MailRequest_Data.Kind & "', '" & _
-                            EscQ(MailRequest_Data.Sender) & "', '" & _
-                            EscQ(MailRequest_Data.Subject) & "', '" & _
+                            SqlText(MailRequest_Data.Sender) & "', '" & _
+                            SqlText(MailRequest_Data.Subject) & "', '" & _
                             Format(MailRequest_Data.SDate) & "', '" & _
                             Format(MailRequest_Data.EDate) & "', '" & _
                             MailRequest_Data.RAddr & "', " & _
                             Format(MailRequest_Data.DataNo)
     End Sub
 
-    Private Function EscQ(ByVal s As String) As String
-        If s Is Nothing Then Return s
-        Return s.Replace("'", "''")
+    Private Function SqlText(ByVal Text As String) As String
+        Return Replace(Text, "'", "''")
     End Function
 
 
