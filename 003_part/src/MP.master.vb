@@ -1171,7 +1171,6 @@ Class MP
             Session("InfiniteRead") = "N"
         End If
         Wstr = System.Configuration.ConfigurationManager.AppSettings("ReadFirst")
-        Session("ReadFirst") = Nothing
         If Wstr <> "" Then
             Session("ReadFirst") = Integer.Parse(Wstr)         ' 既定の表示期間
         End If
