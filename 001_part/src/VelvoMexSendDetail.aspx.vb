@@ -523,9 +523,9 @@ Partial Class VelvoMexSendDetail
 
             Wstr = ""
 
-            Wstr = Wstr & "送信者名," & .DataInfoPickUp.SenderName & vbCrLf
-            Wstr = Wstr & "Subject," & .DataInfoPickUp.Subject & vbCrLf
-            Wstr = Wstr & "送信内容," & .DataInfoPickUp.Message & vbCrLf
+            Wstr = Wstr & "送信者名," & CsvText(.DataInfoPickUp.SenderName) & vbCrLf
+            Wstr = Wstr & "Subject," & CsvText(.DataInfoPickUp.Subject) & vbCrLf
+            Wstr = Wstr & "送信内容," & CsvText(.DataInfoPickUp.Message) & vbCrLf
             Wstr = Wstr & "添付ファイル数," & .DataInfoPickUp.AttachCount.ToString & vbCrLf
             If (.DataInfoPickUp.AttachCount > 0) Then
                 ' File names are listed only when the stored count matches the loaded table;
@@ -534,7 +534,7 @@ Partial Class VelvoMexSendDetail
                 If (.DataInfoPickUp.AttachCount = .SAttachFileCount) Then
                     Wstr = Wstr & "添付ファイル名,"
                     For i = 1 To .SAttachFileCount
-                        Wstr = Wstr & .SAttachFileTBL(i).FName
+                        Wstr = Wstr & CsvText(.SAttachFileTBL(i).FName)
                         If (i <> .SAttachFileCount) Then
                             Wstr = Wstr & ","
                         Else
@@ -550,7 +550,7 @@ Partial Class VelvoMexSendDetail
                 If (.DataInfoPickUp.RAttachCount = .RAttachFileCount) Then
                     Wstr = Wstr & "返信添付ファイル名,"
                     For i = 1 To .RAttachFileCount
-                        Wstr = Wstr & .RAttachFileTBL(i).FName
+                        Wstr = Wstr & CsvText(.RAttachFileTBL(i).FName)
                         If (i <> .RAttachFileCount) Then
                             Wstr = Wstr & ","
                         Else
@@ -601,7 +601,7 @@ Partial Class VelvoMexSendDetail
 
             If (.AddresseeInfoCount > 0) Then
                 For i = 1 To .AddresseeInfoCount
-                    Wstr = Wstr & "宛先,UID," & .AddresseeInfoTBL(i).UID & ",名前," & .AddresseeName(i) & ","
+                    Wstr = Wstr & "宛先,UID," & .AddresseeInfoTBL(i).UID & ",名前," & CsvText(.AddresseeName(i)) & ","
                     If (.AddresseeInfoTBL(i).ReadMark = True) Then
                         Wstr = Wstr & "初回閲覧日付,"
                         Wstr = Wstr & .AddresseeInfoTBL(i).FirstReadDate.Year.ToString & "年" & .AddresseeInfoTBL(i).FirstReadDate.Month.ToString & "月" & .AddresseeInfoTBL(i).FirstReadDate.Day.ToString & "日,"
@@ -622,7 +622,7 @@ Partial Class VelvoMexSendDetail
                                     ' The first matching response is used for both the reply text
                                     ' and the reply date.
                                     If (.ResponseInfoTBL(j).DataNo = .DataInfoPickUp.DataNo And .ResponseInfoTBL(j).UID = .AddresseeInfoTBL(i).UID) Then
-                                        Wstr = Wstr & .ResponseInfoTBL(j).ResponseMessage & ","
+                                        Wstr = Wstr & CsvText(.ResponseInfoTBL(j).ResponseMessage) & ","
                                         MFlag = True
                                         Exit For
                                     End If
@@ -673,6 +673,14 @@ Partial Class VelvoMexSendDetail
         End With
 
     End Sub
+
+    ' A CSV field: quoted, with its quotes doubled, when it holds a comma, a quote or a line break.
+    Private Function CsvText(ByVal Text As String) As String
+        If Text IsNot Nothing AndAlso Text.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & Replace(Text, """", """""") & """"
+        End If
+        Return Text
+    End Function
 
     Protected Sub ButtonClose_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
 

@@ -168,7 +168,7 @@ Public Class SendTests
         ' Two replies, each with a file; u1 has read it.
         W.Sql("VelvoMex4", "UPDATE AddresseeInfo SET ReadMark = TRUE WHERE UID = 'u1' AND DataNo = " & no)
         For Each u In {"u1", "u2"}
-            W.Sql("VelvoMex4", "INSERT INTO ResponseInfo (DataNo, UID, Name, ResponseDate, ResponseMessage, ResponseAttachCount) VALUES (" & no & ", '" & u & "', 'User-" & u & "', '" & Format(Now) & "', 'reply of " & u & "', 1)")
+            W.Sql("VelvoMex4", "INSERT INTO ResponseInfo (DataNo, UID, Name, ResponseDate, ResponseMessage, ResponseAttachCount) VALUES (" & no & ", '" & u & "', 'User-" & u & "', '" & Format(Now) & "', 'reply of " & u & ", in full', 1)")
             Dim rno = CInt(W.Sql("VelvoMex4", "SELECT ResponseNo FROM ResponseInfo WHERE UID = '" & u & "' AND DataNo = " & no))
             W.Sql("VelvoMex4", "INSERT INTO ResponseAttachFile (ResponseNo, FName) VALUES (" & rno & ", 'r-" & u & ".txt')")
             Directory.CreateDirectory(Path.Combine(W.DBPath, "ResAttachFile", rno.ToString()))
@@ -201,7 +201,7 @@ Public Class SendTests
         Dim csv = c.PostAsync(W.BaseUrl & "VelvoMexSendDetail.aspx", New FormUrlEncodedContent(Form(page, "ButtonSave", {}))).Result
         Dim csvText = Text.Encoding.GetEncoding("Shift-JIS").GetString(csv.Content.ReadAsByteArrayAsync().Result)
         Assert.Contains("Subject,Notice1", csvText)
-        Assert.Contains("reply of u1", csvText)
+        Assert.Contains(",""reply of u1, in full"",", csvText)
         Assert.Contains("警告開示日,", csvText)
     End Sub
 
